@@ -263,7 +263,7 @@ Public Class MercuryComm
     ''' </summary>
     Public ReadOnly Property IsConnected As Boolean
         Get
-            If mMe IsNot Nothing AndAlso mMe.CheckConnection() Then Return mConnectionStatus
+            If mMe IsNot Nothing AndAlso mMe.IsConnected Then Return mConnectionStatus
             Return False
         End Get
     End Property
@@ -296,7 +296,7 @@ Public Class MercuryComm
     ''' results of these steps are not checked.
     ''' </summary>
     Private Function FinishConnect() As Boolean
-        If mMe.CheckConnection() Then
+        If mMe.IsConnected Then
 
             ' Gives the module 100 ms after the link is opened before the first command is
             ' sent.
@@ -379,7 +379,8 @@ Public Class MercuryComm
         ' The stream's own rate becomes the requested rate, so FinishConnect compares that
         ' value against 115200.
         mBaudRate = ByteStreamObject.BaudRate
-        mMe.CommSetup(ByteStreamObject)
+        mMe.Disconnect()
+        mMe.Connect(ByteStreamObject)
 
         FinishConnect()
     End Sub
@@ -395,7 +396,7 @@ Public Class MercuryComm
 
         ' mBaudRate keeps whatever value it already had, so the rate drop in FinishConnect
         ' happens only if a rate above 115200 was set earlier.
-        mMe.CommSetup(IPAddress, Port)
+        mMe.ConnectEthernet(IPAddress, Port)
 
         Dim connected As Boolean = FinishConnect()
     End Sub
@@ -411,7 +412,7 @@ Public Class MercuryComm
         ' disconnected first.
         If IsConnected Then Throw New Exception("Communication is already open.")
         'connection makes its best attempt to open port
-        mMe.CommSetup(mPortName, mBaudRate, IO.Ports.Parity.None, 8, IO.Ports.StopBits.One)
+        mMe.ConnectSerial(mPortName, mBaudRate, IO.Ports.Parity.None, 8, IO.Ports.StopBits.One)
         FinishConnect()
     End Sub
 
@@ -466,8 +467,7 @@ Public Class MercuryComm
         ' Errors are ignored so this can be called on a link that is already broken or was
         ' never opened.
         Try
-            mMe.Reset()
-            mMe.Close()
+            mMe.Disconnect()
         Catch ex As Exception
         End Try
     End Sub
@@ -486,7 +486,7 @@ Public Class MercuryComm
         ' The payload is start address (4 bytes), sector (1 byte) and word count (1 byte).
         ' NumWords is a Byte, so at most 255 words can be read in one call.
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(ReadFlashCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(ReadFlashCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMD Message
@@ -494,7 +494,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt32(StartAddress)
         CmdPayload.WriteUInt8(Sector)
         CmdPayload.WriteUInt8(NumWords)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         'Send it
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -520,7 +520,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function GetBootLoaderVersion() As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(BootloaderVersionCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(BootloaderVersionCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'build command message -- no payload
@@ -568,7 +568,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function BootFirmware() As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(BootFirmwareCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(BootFirmwareCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMD Message -- no payload
@@ -590,7 +590,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetBaudRate(ByVal BaudRate As Integer) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetBaudRateCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetBaudRateCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Check input parameters
@@ -601,7 +601,7 @@ Public Class MercuryComm
         'Build CMD Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteInt32(BaudRate)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray())
+        Cmd.SetData(CmdPayload.AsByteArray())
 
         'Send baud rate change
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -611,7 +611,7 @@ Public Class MercuryComm
             If RtnVal Then
                 ' The reply arrives at the old rate, so the host switches only after a SUCCESS
                 ' status. On any other outcome both sides stay at the old rate.
-                mMe.AdjustForNewBaudRate(BaudRate)
+                mMe.SetBaudRate(BaudRate)
             End If
         End If
 
@@ -625,7 +625,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function VerifyImageCRC() As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(VerifyImageCRCCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(VerifyImageCRCCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMD Message -- no payload
@@ -644,7 +644,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function StartBootloader() As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(StartBootLoaderCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(StartBootLoaderCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMD Message -- no payload
@@ -663,7 +663,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function GetCurrentProgram(ByRef ProgCode As ProgramCodes) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetCurrentProgramCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetCurrentProgramCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMD Message - no parameters
@@ -690,7 +690,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function EraseFlashSector(ByVal Password As UInt32, ByVal Sector As FlashMemorySector) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(EraseFlashSectorCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(EraseFlashSectorCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build Cmd Message
@@ -704,7 +704,7 @@ Public Class MercuryComm
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt32(Password)
         CmdPayload.WriteUInt8(Sector)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray())
+        Cmd.SetData(CmdPayload.AsByteArray())
 
         'Erase Flash
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -725,7 +725,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function WriteFlashSector(ByVal Password As UInt32, ByVal StartAddress As UInt32, ByVal Sector As FlashMemorySector, ByVal Data() As Byte) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(WriteFlashSectorCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(WriteFlashSectorCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         ' Same sector rule as EraseFlashSector: any other sector throws before anything is
@@ -744,7 +744,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt32(StartAddress)
         CmdPayload.WriteUInt8(Sector)
         CmdPayload.WriteBytes(Data)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         'Flash FIRMWARE
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -762,7 +762,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function GetSectorSize(ByVal Sector As FlashMemorySector, ByRef SectorSize As UInt32?) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetSectorSizeCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetSectorSizeCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
         ' Cleared first, so SectorSize stays Nothing unless a 4-byte reply arrives, even when
         ' the status reports success.
@@ -771,7 +771,7 @@ Public Class MercuryComm
         'Build CMD Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt8(Sector)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray())
+        Cmd.SetData(CmdPayload.AsByteArray())
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             If Rsp IsNot Nothing Then
@@ -796,7 +796,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function ModifyFlashSector(ByVal Password As UInt32, ByVal StartAddress As UInt32, ByVal Sector As FlashMemorySector, ByVal Data() As Byte) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(ModifyFlashSectorCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(ModifyFlashSectorCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
         ' Same sector rule as EraseFlashSector: any other sector throws before the command is
         ' sent.
@@ -805,6 +805,13 @@ Public Class MercuryComm
             Case Else
                 Throw New ArgumentException(NameOf_INVALID_FIRMWARE_IMG_AREA, NameOf_REGION_PARAM)
         End Select
+
+        Dim CmdPayload As ByteWriter = New ByteWriter(True)
+        CmdPayload.WriteUInt32(Password)
+        CmdPayload.WriteUInt32(StartAddress)
+        CmdPayload.WriteUInt8(Sector)
+        CmdPayload.WriteBytes(Data)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.BOOTLOADER_FLASH_MODIFY_SUCCESS)
@@ -819,7 +826,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function ClearTagBuffer() As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(ClearCacheCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(ClearCacheCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -836,7 +843,7 @@ Public Class MercuryComm
     ''' </summary>
     Public Function ReadTagSingle(ByRef EPCTagData As C1G2.RFIDTag, ByVal Flags As MetaDataFlags, ByVal Timeout_ms As UInt16) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(ReadTagSingleCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(ReadTagSingleCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
         Dim MetaDataFlagsValue As Byte = &HFF
 
@@ -845,7 +852,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt16(Timeout_ms)
         CmdPayload.WriteUInt8(MetaDataFlagsValue)
         CmdPayload.WriteUInt16(Flags)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         ' The host wait is the reader timeout plus the default reply time, so the reply is not
         ' dropped while the reader is still searching.
@@ -912,7 +919,7 @@ Public Class MercuryComm
 
                 End If
             End If
-            RtnVal = (Rsp.Status = StatusCode.MSG_PROTOCOL_NO_TAGS_FOUND)
+            RtnVal = (Rsp.Status = StatusCode.SUCCESS)
         End If
         Return RtnVal
     End Function
@@ -939,7 +946,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function ReadTagMultiple(ByVal SearchFlags As AntennaSelection, ByVal Timeout_ms As UInt16, ByRef NumTagsRead As Byte) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(ReadTagMultipleCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(ReadTagMultipleCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
         ' Reset first, so it stays 0 on timeout or when the reply is not exactly one byte.
         NumTagsRead = 0
@@ -948,7 +955,7 @@ Public Class MercuryComm
         Dim CmdPayload As ByteWriter = New ByteWriter(True)
         CmdPayload.WriteUInt16(SearchFlags)
         CmdPayload.WriteUInt16(Timeout_ms)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         ' The host waits Timeout_ms plus the default reply time. The sum is an Integer here,
         ' so no UInt16 overflow can occur.
@@ -978,7 +985,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function ReadTagMultipleWithData(ByVal SearchFlags As AntennaSelection, ByVal Membank As MemoryBank, ByVal WordPtr As UInt32, ByVal WordCount As Byte, ByVal Timeout_ms As UInt16, ByRef NumTagsRead As Byte) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(ReadTagMultipleCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(ReadTagMultipleCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
         NumTagsRead = 0
 
@@ -997,7 +1004,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt8(CType(Membank, Byte)) 'Membank
         CmdPayload.WriteUInt32(WordPtr) 'Start Address
         CmdPayload.WriteUInt8(WordCount) 'Word Count
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         'send command
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) AndAlso Rsp IsNot Nothing Then
@@ -1032,7 +1039,7 @@ Public Class MercuryComm
                                                          ByVal WordPtr As UInt32, ByVal WordCount As Byte, _
                                                          ByVal Timeout_ms As UInt16, ByRef NumTagsRead As Byte) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(ReadTagMultipleCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(ReadTagMultipleCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMD Message
@@ -1055,7 +1062,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt8(Membank)    'Membank
         CmdPayload.WriteUInt32(WordPtr)   'Start Address
         CmdPayload.WriteUInt8(WordCount)  'Word Count
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         'send command
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) AndAlso Rsp IsNot Nothing Then
@@ -1090,7 +1097,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function ReadTagData(ByVal MemBank As MemoryBank, ByVal WordPointer As UInt32, ByVal WordCount As Byte, ByRef Data() As UInt16, ByVal Timeout_ms As UInt16) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(ReadTagDataCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(ReadTagDataCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMD Message
@@ -1100,7 +1107,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt8(MemBank)
         CmdPayload.WriteUInt32(WordPointer)
         CmdPayload.WriteUInt8(WordCount)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray())
+        Cmd.SetData(CmdPayload.AsByteArray())
 
         'send command
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -1140,7 +1147,7 @@ Public Class MercuryComm
 
     Public Function GetNumberTagsInBuffer(ByRef ReadIndex As UInt16, ByRef WriteIndex As UInt16) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(TagBufferIndexCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(TagBufferIndexCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build Command Message (No Arguments)
@@ -1170,7 +1177,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function GetTagsInBuffer(ByVal Flags As MetaDataFlags, ByRef TagList As List(Of RFIDTag)) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetBufferedTagsCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetBufferedTagsCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
         TagList = New List(Of RFIDTag)()
 
@@ -1178,7 +1185,7 @@ Public Class MercuryComm
         Dim CmdPayload As ByteWriter = New ByteWriter(True)
         CmdPayload.WriteUInt16(Flags)
         CmdPayload.WriteUInt8(0) 'used with some Select Flags
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             If Rsp IsNot Nothing Then
@@ -1254,7 +1261,7 @@ Public Class MercuryComm
         End If
 
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(WriteTagDataCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(WriteTagDataCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMD Message
@@ -1268,7 +1275,7 @@ Public Class MercuryComm
             CmdPayload.WriteBytes(TagFilter.DataToBytes)
         End If
         CmdPayload.WriteUInt16Array(Data)   'Set Bank Data
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
 
@@ -1295,7 +1302,7 @@ Public Class MercuryComm
         End If
 
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(WriteTagDataCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(WriteTagDataCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMD Message
@@ -1306,7 +1313,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt8(CType(Bank, Byte)) 'Bank to Write to
         CmdPayload.WriteUInt32(AccessPassword)
         CmdPayload.WriteUInt16Array(Data)   'Set Bank Data
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.MSG_PROTOCOL_WRITE_SUCCEED)
@@ -1324,7 +1331,7 @@ Public Class MercuryComm
     ''' <remarks>Method will work with existing and/or different protocols.</remarks>
     Public Function C1G2WriteTagEPC(ByVal EPCData() As UInt16, ByVal Timeout_ms As UInt16) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(WriteTagIDCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(WriteTagIDCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMD Message
@@ -1332,7 +1339,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt16(Timeout_ms)
         CmdPayload.WriteUInt16(UnSelection)
         CmdPayload.WriteUInt16Array(EPCData)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         ' The host wait is reader timeout plus default reply time. Timeout_ms above 63035
         ' overflows UInt16 and CUShort throws.
@@ -1352,7 +1359,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function C1G2KillTag(ByVal KillPassword As UInt32, ByVal TagFilter As SelectFilter) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(KillTagCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(KillTagCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build Command Message
@@ -1366,7 +1373,7 @@ Public Class MercuryComm
         If TagFilter.UsePointers Then
             CmdPayload.WriteBytes(TagFilter.DataToBytes)
         End If
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             ' Success is the dedicated kill status.
@@ -1386,7 +1393,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function C1G2LockTag(ByVal AccessPassword As UInt32, ByVal MaskBits As UInt16, ByVal ActionBits As UInt16, ByVal TagFilter As SelectFilter, ByVal Timeout_ms As UInt16) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(LockTagCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(LockTagCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Check that we are trying to lock a single tag, not multiple
@@ -1406,7 +1413,7 @@ Public Class MercuryComm
         If TagFilter.UsePointers Then
             CmdPayload.WriteBytes(TagFilter.DataToBytes)
         End If
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         'Send the Tag-Lock Command
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -1425,7 +1432,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetSingleTagAntennaPort(ByVal TxPort As Antennas, ByVal RxPort As Antennas) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetAntennaPortCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetAntennaPortCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build Cmd Message
@@ -1434,7 +1441,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt8(1) 'number of antennas
         CmdPayload.WriteUInt8(TxPort) 'Transmitting Antenna
         CmdPayload.WriteUInt8(RxPort) 'Receiving Antenna
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         'Set Antennas
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -1450,7 +1457,7 @@ Public Class MercuryComm
     ''' </summary>
     Public Function SetMultiTagAntennaPort(ByVal TxPort As Antennas, ByVal RxPort As Antennas) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetAntennaPortCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetAntennaPortCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build Cmd Message
@@ -1458,7 +1465,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt8(1) 'number of antennas
         CmdPayload.WriteUInt8(TxPort) 'Transmitting Antenna
         CmdPayload.WriteUInt8(RxPort) 'Receiving Antenna
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         'Set Antennas
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -1475,7 +1482,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetMultiAntennaSearchConfigurations(ByVal LogicalAnts As List(Of LogicalAntenna)) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetAntennaPortCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetAntennaPortCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         ' Fewer than two pairs, or Nothing, returns False without sending anything.
@@ -1489,7 +1496,7 @@ Public Class MercuryComm
             CmdPayload.WriteUInt8(LogicalAnt.TxAntenna) 'Transmitting Antenna
             CmdPayload.WriteUInt8(LogicalAnt.RxAntenna) 'Receiving Antenna
         Next
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         'Set Antennas
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -1507,13 +1514,13 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetReadTxPower(ByVal TxPower_cdBm As UInt16) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetReadTxPowerCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetReadTxPowerCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build Command Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt16(TxPower_cdBm)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         'Write Reader TxPower data
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -1530,13 +1537,13 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetWriteTxPower(ByVal TxPower_cdBm As UInt16) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetWriteTxPowerCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetWriteTxPowerCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build Command Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt16(TxPower_cdBm)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         'Send Command
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -1553,13 +1560,13 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetCurrentTagProtocol(ByVal CurrentProtocol As UInt16) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetTagProtocolCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetTagProtocolCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt16(CurrentProtocol)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.SUCCESS)
@@ -1576,7 +1583,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetFrequencyHopTable(ByVal HopTable() As UInt32) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetFrequencyHopTableCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetFrequencyHopTableCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         ' More than 50 entries throws before sending. A full table of 50 entries is 200 bytes
@@ -1588,7 +1595,7 @@ Public Class MercuryComm
         'Build CMd Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt32Array(HopTable)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.SUCCESS)
@@ -1604,7 +1611,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetRegulatoryHopTime(ByVal RegulatoryHopTime_ms As UInt32) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetReaderConfigurationCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetReaderConfigurationCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
@@ -1612,7 +1619,7 @@ Public Class MercuryComm
         ' The config code byte goes first, followed by the 4-byte hop time.
         CmdPayload.WriteUInt8(ReaderConfigCode.REGULATORY_HOP_TIME)
         CmdPayload.WriteUInt32(RegulatoryHopTime_ms)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.SUCCESS)
@@ -1629,7 +1636,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetUserGPOutputs(ByVal Output As GPOutput, ByVal Value As Boolean) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetUserGPOCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetUserGPOCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
@@ -1637,7 +1644,7 @@ Public Class MercuryComm
         ' Two bytes: the output number, then its level.
         CmdPayload.WriteUInt8(Output)
         CmdPayload.WriteBoolean(Value)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.SUCCESS)
@@ -1653,7 +1660,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function GetUserGPOutputs(ByRef Outputs() As Boolean) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetUserGPOCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetUserGPOCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -1680,13 +1687,13 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetCurrentRegion(ByVal Region As RegionCodes) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetRegionCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetRegionCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt8(Region)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.SUCCESS)
@@ -1710,13 +1717,13 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetPowerMode(ByVal PMode As PowerMode) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetPowerModeCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetPowerModeCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt8(PMode)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.SUCCESS)
@@ -1732,7 +1739,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetUserMode(ByVal Mode As UserMode) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetUserModeCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetUserModeCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Check input parameter value
@@ -1743,7 +1750,7 @@ Public Class MercuryComm
         'Build CMd Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt8(Mode)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.SUCCESS)
@@ -1760,7 +1767,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetReaderConfiguration(ByVal ConfigCode As ReaderConfigCode, ByVal Value As Byte) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetReaderConfigurationCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetReaderConfigurationCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
@@ -1768,7 +1775,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt8(ReaderConfigCode.RETURN_SELECT_DATA)
         CmdPayload.WriteUInt8(ConfigCode)
         CmdPayload.WriteUInt8(Value)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.SUCCESS)
@@ -1787,7 +1794,7 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function SetProtocolConfiguration(ByVal Protocol As ProtocolValue, ByVal Parameter As Byte, ByVal ParamOption As Byte?, ByVal Value As Byte?) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(SetProtocolConfigurationCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(SetProtocolConfigurationCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
@@ -1803,7 +1810,7 @@ Public Class MercuryComm
         If Value IsNot Nothing Then
             CmdPayload.WriteUInt8(CByte(Value))
         End If
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.SUCCESS)
@@ -1822,14 +1829,14 @@ Public Class MercuryComm
     ''' <remarks></remarks>
     Public Function GetHardwareVersion(ByVal Flags As Byte, ByRef Data() As Byte) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetHardwareVersionCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetHardwareVersionCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt8(0) 'Unused
         CmdPayload.WriteUInt8(Flags) 'Soft Version / Serial Number
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             ' Data takes the raw reply whatever its status, so it can hold bytes from an error
@@ -1864,7 +1871,7 @@ Public Class MercuryComm
 
     Public Function GetAntennaConfiguration(ByVal TxPort As Antennas, ByVal RxPort As Antennas) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetAntennaConfigurationCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetAntennaConfigurationCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
@@ -1872,7 +1879,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt8(0)
         CmdPayload.WriteUInt8(TxPort)
         CmdPayload.WriteUInt8(RxPort)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
 
@@ -1883,7 +1890,7 @@ Public Class MercuryComm
 
     Public Function GetReadTxPower(ByRef TxPower_cdBm As Int16, ByRef MaxTxPower_cdBm As Int16, ByRef MinTxPower_cdBm As Int16) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetReadTxPowerCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetReadTxPowerCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         ' Zeroed first, so all three stay 0 unless a full 7-byte reply arrives.
@@ -1895,7 +1902,7 @@ Public Class MercuryComm
         Dim CmdPayload As New ByteWriter(True)
         ' Option 1 asks for the current power plus the max and min limits.
         CmdPayload.WriteUInt8(1) 'read tx power with limits
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             If Rsp IsNot Nothing Then
@@ -1922,13 +1929,13 @@ Public Class MercuryComm
 
     Public Function GetWriteTxPower(ByRef TxPower_cdBm As UInt16) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetWriteTxPowerCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetWriteTxPowerCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt8(0) 'write tx power only
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             If Rsp IsNot Nothing Then
@@ -1952,7 +1959,7 @@ Public Class MercuryComm
 
     Public Function GetCurrentTagProtocol(ByRef CurrentProtocol As ApplicationProtocol) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetTagProtocolCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetTagProtocolCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -1970,7 +1977,7 @@ Public Class MercuryComm
 
     Public Function GetFrequencyHopTable(ByRef HopTable() As UInt32) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetFrequencyHopTableCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetFrequencyHopTableCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
         ' Cleared first, so it stays Nothing when no reply arrives.
         HopTable = Nothing
@@ -1988,13 +1995,13 @@ Public Class MercuryComm
 
     Public Function GetRegulatoryHopTime(ByRef RegulatoryHopTime_ms As UInt32) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetReaderConfigurationCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetReaderConfigurationCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt8(ReaderConfigCode.REGULATORY_HOP_TIME)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             If Rsp IsNot Nothing Then
@@ -2013,7 +2020,7 @@ Public Class MercuryComm
 
     Public Function GetUserGPInputs(ByRef Input1 As Boolean, ByRef Input2 As Boolean) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetUserGPICmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetUserGPICmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
         ' Both inputs report False unless a 2-byte reply arrives.
         Input1 = False
@@ -2034,7 +2041,7 @@ Public Class MercuryComm
 
     Public Function GetCurrentRegion(ByRef Region As RegionCodes) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetRegionCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetRegionCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -2051,7 +2058,7 @@ Public Class MercuryComm
 
     Public Function GetPowerMode(ByRef PMode As PowerMode) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetPowerModeCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetPowerModeCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -2067,7 +2074,7 @@ Public Class MercuryComm
 
     Public Function GetUserMode(ByRef Mode As UserMode) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetUserModeCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetUserModeCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -2083,14 +2090,14 @@ Public Class MercuryComm
 
     Public Function GetReaderConfiguration(ByVal ConfigCode As ReaderConfigCode, ByRef Value As Byte) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetReaderConfigurationCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetReaderConfigurationCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt8(ReaderConfigCode.RETURN_SELECT_DATA)
         CmdPayload.WriteUInt8(ConfigCode)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             If Rsp IsNot Nothing Then
@@ -2107,14 +2114,14 @@ Public Class MercuryComm
 
     Public Function GetProtocolConfiguration(ByVal Protocol As ProtocolValue, ByVal Parameter As Byte, ByRef Value As Byte) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetProtocolConfigurationCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetProtocolConfigurationCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt8(Protocol)
         CmdPayload.WriteUInt8(Parameter)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             If Rsp IsNot Nothing Then
@@ -2132,14 +2139,14 @@ Public Class MercuryComm
 
     Public Function GetReaderStatistics(ByVal RequestedStatFlag As StatisticsFlag, ByRef Value As Byte) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetReaderStatisticsCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetReaderStatisticsCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Build CMd Message
         Dim CmdPayload As New ByteWriter(True)
         CmdPayload.WriteUInt8(0)
         CmdPayload.WriteUInt8(RequestedStatFlag)
-        Cmd.SetPayLoad(CmdPayload.AsByteArray)
+        Cmd.SetData(CmdPayload.AsByteArray)
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
             RtnVal = (Rsp.Status = StatusCode.SUCCESS)
@@ -2149,7 +2156,7 @@ Public Class MercuryComm
 
     Public Function GetAvailableProtocols(ByRef AvailableProtocols() As ApplicationProtocol) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetAvailableTagProtocolsCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetAvailableTagProtocolsCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         AvailableProtocols = Nothing
@@ -2169,7 +2176,7 @@ Public Class MercuryComm
 
     Public Function GetAvailableRegions(ByRef AvailableRegions As List(Of RegionCodes)) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetAvailableRegionsCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetAvailableRegionsCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         ' Always a new list, so a list held by the caller is replaced. It stays empty when no
@@ -2189,7 +2196,7 @@ Public Class MercuryComm
 
     Public Function GetCurrentTemperature(ByRef TempDegreesC As Byte) As Boolean
         Dim RtnVal As Boolean = False
-        Dim Cmd As MercuryCmdFrame = mMe.NewCmd(GetTemperatureCmd.Code)
+        Dim Cmd As MercuryCmdFrame = New MercuryCmdFrame(GetTemperatureCmd.Code)
         Dim Rsp As MercuryRspFrame = Nothing
 
         If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
@@ -2222,7 +2229,7 @@ Public Class MercuryComm
         ' exception rather than False. Every command method behaves this way. Exceptions
         ' raised while sending or receiving are logged and become False. When the result is
         ' True, Rsp is never Nothing.
-        If Not mMe.CheckConnection() Then Throw New Exception("MercuryRegion is Not Connected")
+        If Not mMe.IsConnected Then Throw New Exception("MercuryRegion is Not Connected")
         Dim RtnVal As Boolean = False
         Try
             If TxCmd(Cmd) Then
@@ -2241,12 +2248,12 @@ Public Class MercuryComm
     ''' </summary>
     Protected Function TxCmd(ByVal Cmd As MercuryCmdFrame) As Boolean
         ' Same link check as TxCmdRxRsp, so a direct call also throws on a closed link.
-        If Not mMe.CheckConnection() Then Throw New Exception("MercuryRegion is Not Connected")
+        If Not mMe.IsConnected Then Throw New Exception("MercuryRegion is Not Connected")
         Dim RtnVal As Boolean = False
         Try
             Logger.LogDebug("Tx'ing Cmd: {0}", Cmd)
 
-            If mMe.Send(Cmd) Then
+            If mMe.TxCommand(Cmd) Then
                 RtnVal = True
             Else
                 'TX/RX error
@@ -2266,7 +2273,7 @@ Public Class MercuryComm
     ''' timeout Rsp stays Nothing, the link is marked down and the result is False.
     ''' </summary>
     Protected Function RxRsp(ByRef Rsp As MercuryRspFrame, ByVal TimeOut_ms As Integer) As Boolean
-        If Not mMe.CheckConnection() Then Throw New Exception("MercuryRegion is Not Connected")
+        If Not mMe.IsConnected Then Throw New Exception("MercuryRegion is Not Connected")
         Dim RtnVal As Boolean = False
         ' Cleared before waiting so LastStatusCode never shows an earlier command's code. If
         ' GetRsp throws, the exception is only logged, LastStatusCode stays SUCCESS and the
@@ -2275,7 +2282,7 @@ Public Class MercuryComm
         Rsp = Nothing
 
         Try
-            Rsp = mMe.GetRsp(TimeOut_ms)
+            Rsp = MercuryRspFrame.TryCreate(mMe.RxResponse(TimeOut_ms))
             If Rsp IsNot Nothing Then
 
                 ' Any frame proves the link works, so a reply after an earlier timeout brings
@@ -2314,7 +2321,7 @@ Public Class MercuryComm
         End If
         If disposing Then
             If (Me.mMe IsNot Nothing) Then
-                Me.mMe.Close()
+                Me.mMe.Dispose()
             End If
         End If
         Me.mDisposed = True

@@ -177,7 +177,7 @@ Public Class MercuryFrame
                 If ((Bytes(intOffset) And bCurrentBitMask) = bCurrentBitMask) Then wRegister = wRegister Or 1US
 
                 ' The polynomial is applied after the new bit has entered bit 0.
-                If bitCarry Then wRegister = wRegister Xor &H8005US    ' Apply polynomial X16 + x15 + x2 + x0 if carry
+                If bitCarry Then wRegister = wRegister Xor &H1021US    ' Apply CRC-CCITT polynomial x16 + x12 + x5 + x0 if carry
                 bCurrentBitMask = bCurrentBitMask >> 1US
             Next
 
@@ -253,7 +253,7 @@ Public Class MercuryFrame
         Dim BytesRemaining As Byte() = New Byte(FrameLength - 1 + 1 - 1) {}
 
         If FrameLength > 0 Then
-            Buffer.BlockCopy(Data, Result.Length, BytesRemaining, 0, FrameLength)
+            Buffer.BlockCopy(Data, CInt(Reader.Offset), BytesRemaining, 0, FrameLength)
         End If
         ' The caller's array becomes only the bytes after this frame, or an empty array when none
         ' remain.

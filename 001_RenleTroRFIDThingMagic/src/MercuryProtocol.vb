@@ -91,6 +91,14 @@ Public Class MercuryProtocol : Implements IDisposable
         End If
     End Sub
 
+    ''' <summary>Discards every received byte and frame not yet taken; the link stays open.</summary>
+    Public Sub Reset()
+        ReDim mRxBuffer(0)
+        Dim Frame As MercuryFrame = Nothing
+        While mRxQueue.Dequeue(Frame, 0)
+        End While
+    End Sub
+
     Public Sub SetBaudRate(ByVal BaudRate As Integer)
         ' Requires a prior Connect. With no connector this line throws.
         mConnector.BaudRate = BaudRate
