@@ -37,6 +37,11 @@ Public Class FTDIUSBPort
     ''' </summary>
     Private classSyncronization As AutoResetEvent
     ''' <summary>
+    ''' Set when the driver refused event notification: ThreadLoop then checks the queue on every
+    ''' poll interval instead of waiting for the signal.
+    ''' </summary>
+    Private PollQueue As Boolean
+    ''' <summary>
     ''' Read threshold.
     ''' </summary>
     Private readThreshold% = 1
@@ -221,6 +226,7 @@ Public Class FTDIUSBPort
             ' ThreadLoop waits on it from its first pass.
             classSyncronization = New AutoResetEvent(False)
             ftStatus = FT_SetEventNotification(ftHandle, 1, classSyncronization)
+            PollQueue = ftStatus <> FTDI.StatusCode.OK
             loopThread = New Thread(AddressOf ThreadLoop)
             loopThread.Name = "Threaded Loop"
             loopThread.Start()
@@ -236,6 +242,7 @@ Public Class FTDIUSBPort
         If IsOpen Then
             classSyncronization = New AutoResetEvent(False)
             ftStatus = FT_SetEventNotification(ftHandle, 1, classSyncronization)
+            PollQueue = ftStatus <> FTDI.StatusCode.OK
             loopThread = New Thread(AddressOf ThreadLoop)
             loopThread.Name = "Threaded Loop"
             loopThread.Start()
@@ -255,6 +262,8 @@ Public Class FTDIUSBPort
         End If
         ' The handle is closed even when no thread was running.
         ftStatus = FT_Close(ftHandle)
+        ftHandle = IntPtr.Zero
+        IsOpen = False
     End Sub
 
     Public Sub DiscardOutBuffer()
@@ -619,7 +628,7 @@ Public Class FTDIUSBPort
             ' timeout lets the loop see StopNow within about 5 ms even when no data arrives.
             ' The AutoResetEvent clears itself on return, so several signals during one pass
             ' wake the loop only once.
-            If classSyncronization.WaitOne(POLL_INTERVAL_MS, False) Then
+            If classSyncronization.WaitOne(POLL_INTERVAL_MS, False) OrElse PollQueue Then
                 SyncLock New Object
                     ftStatus = FT_GetQueueStatus(ftHandle, RxBytes)
                 End SyncLock
