@@ -30,7 +30,6 @@ Public Class FtdiTests
             Assert.True(FTDIUSBPort.GetDeviceList(devices))
             Assert.Equal("RDR12345", devices.Single().SerialNumber)
             Assert.Equal(FTDIUSBPort.VIDPID_GEMINI200, devices(0).ID)
-            Assert.Equal({"RDR12345"}, FTDI.GetPorts())
 
             Dim link As New FTDIUSBConnection("RDR12345", 115200, FTDI.Data_Bits.BITS_8, FTDI.Parity.NONE, FTDI.Stop_Bits.STOP_BITS_1)
             Dim received As New List(Of Byte)

@@ -110,6 +110,12 @@ Public Enum RegionCodes As Byte
     URY1 = 1
 End Enum
 
+''' <summary>Bootloader commands named by the flashing caller: the opcodes that carry them.</summary>
+Public Enum BootLoaderCommands As UInt32
+    BOOT_FW_UPDATE = StartBootLoaderCmd.Code
+    BOOT_WRITE_FLASH = WriteFlashSectorCmd.Code
+End Enum
+
 Public Enum FlashMemorySector As Byte
     BOOT_FIRMWARE_OR_BOOT_BOOTLOADER_A_OR_B_OR_BOOT_APP = 1
     APP = 2

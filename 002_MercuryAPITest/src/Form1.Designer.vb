@@ -211,7 +211,7 @@ Partial Class Form1
         Me.grpTagRead.Enabled = False
         Me.grpTagRead.Location = New System.Drawing.Point(1, 182)
         Me.grpTagRead.Name = "grpTagRead"
-        Me.grpTagRead.Size = New System.Drawing.Size(428, 615)
+        Me.grpTagRead.Size = New System.Drawing.Size(770, 615)
         Me.grpTagRead.TabIndex = 15
         Me.grpTagRead.TabStop = False
         Me.grpTagRead.Text = "Tag Read "
@@ -369,7 +369,7 @@ Partial Class Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1196, 829)
+        Me.ClientSize = New System.Drawing.Size(1196, 920)
         Me.Controls.Add(Me.cbAutoIncrement)
         Me.Controls.Add(Me.btnIncrement)
         Me.Controls.Add(Me.txtTagID)

@@ -30,6 +30,14 @@ Public Class Form1
         GetPorts()
     End Sub
 
+    ''' <summary>Carries the settings of an earlier version over, once.</summary>
+    Private Sub SetupApplication()
+        If Not My.Settings.SettingsUpgraded Then
+            My.Settings.Upgrade()
+            My.Settings.SettingsUpgraded = True
+        End If
+    End Sub
+
     Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
         MyBase.OnFormClosing(e)
         ClosePort()
@@ -42,7 +50,7 @@ Public Class Form1
     Private Sub ClosePort()
         Try
             If reader IsNot Nothing Then
-                Dim closed As Boolean = reader.Disconnect()
+                reader.Disconnect()
                 reader.Dispose()
             End If
 
@@ -52,7 +60,9 @@ Public Class Form1
 
     Private Function GetReader(usbPortNumber As String, baudrate As Integer) As Boolean
 
-        If String.Equals(cboPort.Text, "Select Port") Then
+        reader = New MercuryComm()
+
+        If cboPort.Text.StartsWith("COM") OrElse cboPort.Text.StartsWith("/dev/tty") Then
 
             reader.BaudRate = baudrate
 
@@ -60,7 +70,7 @@ Public Class Form1
 
         Else
 
-            Dim settings As RenleTro.FTDI.FTDIUSBConnection = New RenleTro.FTDI.FTDIUSBConnection(cboPort.Text, baudrate, RenleTro.FTDI.FTDI.Data_Bits.Data_Bits_8, RenleTro.FTDI.FTDI.Parity.No_Parity, RenleTro.FTDI.FTDI.Stop_Bits.Stop_Bits_1)
+            Dim settings As RenleTro.FTDI.FTDIUSBConnection = New RenleTro.FTDI.FTDIUSBConnection(cboPort.Text, baudrate, RenleTro.FTDI.FTDI.Data_Bits.BITS_8, RenleTro.FTDI.FTDI.Parity.NONE, RenleTro.FTDI.FTDI.Stop_Bits.STOP_BITS_1)
 
             reader.Connect(settings)
 
@@ -85,13 +95,13 @@ Public Class Form1
         Next item
 
         Dim mts As List(Of RenleTro.FTDI.FTDI.DeviceInfo) = Nothing
-        Dim s As RenleTro.FTDI.FTDI.StatusCode = RenleTro.FTDI.FTDI.StatusCode.Success
+        Dim s As RenleTro.FTDI.FTDI.StatusCode = RenleTro.FTDI.FTDI.StatusCode.OK
 
         ' Each matching device is added by serial number and selected, so the last match stays
         ' selected.
-        If RenleTro.FTDI.FTDI.GetDevices(mts, s) Then
+        If FTDIUSBPort.GetDeviceList(mts, s) Then
             For Each item As RenleTro.FTDI.FTDI.DeviceInfo In mts
-                If item.ID = 1027 Then
+                If item.ID = MercuryComm.FTDIUSB_PID Then
                     cboPort.SelectedIndex = cboPort.Items.Add(item.SerialNumber)
                 End If
             Next
@@ -123,7 +133,7 @@ Public Class Form1
             End If
         End If
 
-        If ConnectReader(cboPort.Text) Then
+        If GetReader(cboPort.Text, 115200) Then
 
             grpTagRead.Enabled = True
 
@@ -145,8 +155,8 @@ Public Class Form1
 
         lblSupportedProtocols.Text = reader.SupportedProtocols
         lblHWVersion.Text = reader.HardwareVersion
-        lblApplicationFWDate.Text = reader.ApplicationFirmwareBuildDate
-        lblFWVersion.Text = reader.ApplicationFirmwareVersion
+        lblApplicationFWDate.Text = reader.ApplicationFWDate
+        lblFWVersion.Text = reader.ApplicationFWVersion
         lblBLVersion.Text = reader.BootLoaderVersion
 
     End Sub
@@ -167,7 +177,7 @@ Public Class Form1
         lsvTags.Items.Clear()
 
         ' Read count and RSSI are requested because they fill the second and third columns.
-        If reader.ReadTags(MetaDataFlags.READCOUNT Or MetaDataFlags.RSSI, tagIDs) Then
+        If reader.GetTagsInBuffer(MetaDataFlags.READCOUNT Or MetaDataFlags.RSSI, tagIDs) Then
 
             For Each cTag As C1G2.RFIDTag In tagIDs
 
@@ -198,7 +208,7 @@ Public Class Form1
 
         If reader IsNot Nothing Then
 
-            If reader.WriteTagEpcHex(UInt32.MaxValue, MemoryBank.Epc, &H20UI, epcBytes) Then
+            If reader.C1G2WriteMemoryBank(2UI, MemoryBank.Epc, UInt32.MaxValue, epcBytes) Then
 
                 txtTagID.BackColor = Color.LightGreen
                 txtTagID.ForeColor = Color.Black
@@ -217,7 +227,7 @@ Public Class Form1
         Dim antennaByte As Byte = 0
         lblNumTags.Text = "0"
 
-        If reader.ReadTagData(AntennaSelection.Normal, MemoryBank.TidMemory, 2, CByte(&H8), 0, antennaByte) Then
+        If reader.ReadTagMultipleWithData(AntennaSelection.Normal, MemoryBank.TidMemory, 2, CByte(&H8), 0, antennaByte) Then
             lblNumTags.Text = antennaByte.ToString()
         End If
     End Sub
@@ -227,7 +237,7 @@ Public Class Form1
         Dim tag As C1G2.RFIDTag = Nothing
         lsvTags.Items.Clear()
 
-        If reader.ReadTags(tag, MetaDataFlags.READCOUNT Or MetaDataFlags.RSSI, 500) Then
+        If reader.ReadTagSingle(tag, MetaDataFlags.READCOUNT Or MetaDataFlags.RSSI, 500) Then
             Dim item As ListViewItem = New ListViewItem(tag.EPCString)
             item.Tag = tag.PC
             lsvTags.Items.Add(item)
@@ -247,21 +257,21 @@ Public Class Form1
             ' column, so only the tag with that EPC is written and killed.
             Dim selectFilter As SelectFilter = New SelectFilter(SelectContents.UII, False, False, 0, 0, epc)
 
-            Dim killPassword() As UShort = AddressExtensions.HexToUshortArray("<KILL_PASSWORD_HEX>")
+            Dim killPassword() As UShort = AddressExtensions.HexToUshortArray(KillPass.ToString("X8"))
 
             ' The kill is attempted only after the kill password has been written to word 0 of the
             ' Reserved bank. KillTag then authenticates with KillPass, so the words written here
             ' must hold the same 32-bit value. Killing is permanent for the tag.
-            If reader.WriteTagMemWords(0, MemoryBank.Reserved, 0, selectFilter, killPassword, 500) Then
+            If reader.C1G2WriteMemoryBank(0, MemoryBank.Reserved, 0, selectFilter, killPassword, 500) Then
 
-                If reader.KillTag(KillPass, selectFilter) Then
+                If reader.C1G2KillTag(KillPass, selectFilter) Then
                     RenleTro.Logger.Log(RenleTro.Logger.LogLevel.Debug, "Tag was killed.", New Object() {})
                 Else
-                    RenleTro.Logger.Log(RenleTro.Logger.LogLevel.Debug, "Tag was not killed. Error {0}: {1}", New Object() {reader.LastErrorCode, reader.LastErrorMessage})
+                    RenleTro.Logger.Log(RenleTro.Logger.LogLevel.Debug, "Tag was not killed. Error {0}: {1}", New Object() {reader.LastStatusCode, reader.LastStatusMessage})
                 End If
 
             Else
-                RenleTro.Logger.Log(RenleTro.Logger.LogLevel.Debug, "Kill password was not written. Error {0}: {1}", New Object() {reader.LastErrorCode, reader.LastErrorMessage})
+                RenleTro.Logger.Log(RenleTro.Logger.LogLevel.Debug, "Kill password was not written. Error {0}: {1}", New Object() {reader.LastStatusCode, reader.LastStatusMessage})
             End If
 
         End If

@@ -25,7 +25,7 @@ Partial Public Class M5eControl
     ''' Shared by every connect and by DetectReader. It must be filled before either runs, since For
     ''' Each over Nothing throws.
     ''' </summary>
-    Protected Shared BaudRateList As List(Of UInt32)
+    Protected Shared BaudRateList As New List(Of UInt32) From {115200UI, 9600UI, 19200UI, 38400UI, 57600UI, 230400UI, 460800UI, 921600UI}
 
     '*******************************************************************************
     '* Member Variables
@@ -243,7 +243,7 @@ Partial Public Class M5eControl
     Public ReadOnly Property IsConnected As Boolean
         Get
             ' Also False before mMercuryComm exists. The worker reconnects whenever this is False.
-            Return If(mMercuryComm Is Nothing, False, mMercuryComm.IsOpen())
+            Return If(mMercuryComm Is Nothing, False, mMercuryComm.IsConnected)
         End Get
     End Property
 
@@ -336,7 +336,7 @@ Partial Public Class M5eControl
 
     Public ReadOnly Property Id As String
         Get
-            Return If(mMercuryComm Is Nothing, Nothing, mMercuryComm.Model)
+            Return If(mMercuryComm Is Nothing, Nothing, mMercuryComm.ReaderSerialNumber)
         End Get
     End Property
 
@@ -543,7 +543,7 @@ Partial Public Class M5eControl
 
                         Case WaitHandle.WaitTimeout
                             'Wakeup Reader & Poll for Temperature Changes
-                            If Not mMercuryComm.GetTemperature(mTempDegreesC) Then
+                            If Not mMercuryComm.GetCurrentTemperature(mTempDegreesC) Then
                                 ' A failed temperature read is treated as a lost reader.
                                 ' Disconnecting makes the next pass reconnect and reconfigure.
                                 RaiseEvent StatusChange(Me, CtrlState.Faulted)
@@ -595,7 +595,7 @@ Partial Public Class M5eControl
 
                             End If
 
-                            PollReader(CByte(1), CUShort(500))
+                            PollReader(CUShort(500))
 
                         Case 5 'Mass Tag Clear
                             ReadMassTag()
@@ -654,13 +654,13 @@ Partial Public Class M5eControl
                 RaiseEvent FlashingFWStatus(0, Nothing)
 
                 Thread.Sleep(1000)
-                mMercuryComm.BootLoaderCommand(CInt(BootLoaderCommands.BOOT_FW_UPDATE))
+                mMercuryComm.StartBootloader()
                 Thread.Sleep(1000)
-                Dim BLVersionOk As Boolean = mMercuryComm.VerifyBLVersion()
+                Dim BLVersionOk As Boolean = mMercuryComm.GetBootLoaderVersion()
 
                 RaiseEvent FlashingFWStatus(0, Nothing)
 
-                Dim Result As Boolean = mMercuryComm.BootLoaderLockCommand(CUInt(0), FlashMemorySector.FS_HI_Data)
+                Dim Result As Boolean = mMercuryComm.EraseFlashSector(CUInt(0), FlashMemorySector.FS_HI_Data)
                 ' The payload is written from offset &H100 in chunks of up to &H1FF00 bytes. A
                 ' full first chunk therefore ends exactly at &H20000 (256 + 130816 = 131072).
                 ' Index advances by each chunk's real length.
@@ -679,7 +679,10 @@ Partial Public Class M5eControl
                         Exit Sub
                     End If
 
-                    Result = mMercuryComm.BootLoaderWriteCommand(CUInt(BootLoaderCommands.BOOT_WRITE_FLASH), Index, FlashMemorySector.FS_HI_Data, Data)
+                    ' One frame carries at most 246 data bytes, so the chunk goes out as several writes.
+                    For Offset As Integer = 0 To Data.Length - 1 Step 240
+                        Result = mMercuryComm.WriteFlashSector(CUInt(BootLoaderCommands.BOOT_WRITE_FLASH), CUInt(Index + Offset), FlashMemorySector.FS_HI_Data, ArrayEx.GetSubset(Data, Offset, Math.Min(240, Data.Length - Offset)))
+                    Next
 
                     Index = CUInt(Index + Data.Length)
 
@@ -715,7 +718,7 @@ Partial Public Class M5eControl
 
                 Dim Result As Boolean = ConfigTxPower()
 
-                PollReader(CByte(1), CUShort(Evnt.Data))
+                PollReader(CUShort(Evnt.Data))
 
             Case CtrlEventId.ReadTagStop
 
@@ -890,37 +893,37 @@ Partial Public Class M5eControl
 
         ' Each configuration step runs only if the previous one succeeded. The first failure skips
         ' the rest and closes the port below. GetRegion's result does not gate the chain.
-        If (mMercuryComm.IsOpen()) Then
-            Result = mMercuryComm.SetTagProtocol(&H5US)
+        If (mMercuryComm.IsConnected) Then
+            Result = mMercuryComm.SetCurrentTagProtocol(&H5US)
 
-            Dim RegionRead As Boolean = mMercuryComm.GetRegion(mOperatingRegion)
+            Dim RegionRead As Boolean = mMercuryComm.GetCurrentRegion(mOperatingRegion)
 
             If Result Then
-                Result = mMercuryComm.SetRegion(mOperatingRegion)
+                Result = mMercuryComm.SetCurrentRegion(mOperatingRegion)
             End If
 
             If Result Then
                 'set valid antennas
-                Result = mMercuryComm.SetReaderConfig(ReaderConfigCode.GEN2_ANTENNA_PORTS, CType(Antennas.Antenna_1 Or Antennas.Antenna_2 Or Antennas.Antenna_3 Or Antennas.Antenna_4, Byte))
+                Result = mMercuryComm.SetReaderConfiguration(ReaderConfigCode.GEN2_ANTENNA_PORTS, CType(Antennas.Antenna_1 Or Antennas.Antenna_2 Or Antennas.Antenna_3 Or Antennas.Antenna_4, Byte))
             End If
 
             If Result Then
-                Result = mMercuryComm.SetReaderConfig(ReaderConfigCode.UNIQUE_BY_ANTENNA, CType(0, Byte))
+                Result = mMercuryComm.SetReaderConfiguration(ReaderConfigCode.UNIQUE_BY_ANTENNA, CType(0, Byte))
             End If
 
             If Result Then
-                Result = mMercuryComm.SetReaderConfig(ReaderConfigCode.LINK_PROFILE, CType(0, Byte))
+                Result = mMercuryComm.SetReaderConfiguration(ReaderConfigCode.LINK_PROFILE, CType(0, Byte))
             End If
 
             If Result Then
-                Result = mMercuryComm.SetReaderConfig(ReaderConfigCode.IS_HOP_ON_TEMP, CType(0, Byte))
+                Result = mMercuryComm.SetReaderConfiguration(ReaderConfigCode.IS_HOP_ON_TEMP, CType(0, Byte))
             End If
 
             If (Result) Then
                 'Set Worked, We are good to continue.
                 'Send the reader connected and the serial number
                 RaiseEvent ConnectionStatusChanged(True)
-                RaiseEvent ReaderInformationChange(Me, mMercuryComm.CachedReaderInfo, mMercuryComm.Model)
+                RaiseEvent ReaderInformationChange(Me, mMercuryComm.ReaderInfo, mMercuryComm.ReaderSerialNumber)
 
                 ' mIsIdle becomes True only after every configuration step has succeeded.
                 mIsIdle = True
@@ -928,8 +931,8 @@ Partial Public Class M5eControl
             End If
 
             'Set Failed, we are broken.
-            If mMercuryComm.IsOpen() Then
-                mMercuryComm.Close()
+            If mMercuryComm.IsConnected Then
+                mMercuryComm.Disconnect()
             End If
         End If
 
@@ -940,16 +943,16 @@ Partial Public Class M5eControl
         If mMercuryComm Is Nothing Then
             mMercuryComm = New MercuryComm()
         Else 'This function will close everything before opening.
-            mMercuryComm.Close()
+            mMercuryComm.Disconnect()
         End If
 
         ' Rates are tried in BaudRateList order, and the first that opens is kept.
         If Not String.IsNullOrWhiteSpace(DevComPort) Then
             'Tries to Open
             For Each TestBaudRate As Integer In BaudRateList
-                mMercuryComm.Open(DevComPort, TestBaudRate)
+                mMercuryComm.Connect(DevComPort, TestBaudRate)
 
-                If (mMercuryComm.IsOpen()) Then
+                If (mMercuryComm.IsConnected) Then
                     BaudRate = CUInt(TestBaudRate)
                     Exit For
                 End If
@@ -957,10 +960,10 @@ Partial Public Class M5eControl
         End If
 
         ' Raised as soon as the port opens, before ConnectToReader configures the reader.
-        RaiseEvent ConnectionStatusChanged(mMercuryComm.IsOpen())
+        RaiseEvent ConnectionStatusChanged(mMercuryComm.IsConnected)
 
         'Return Nothing if we connected, or an error message if we failed
-        If mMercuryComm.IsOpen() Then
+        If mMercuryComm.IsConnected Then
             Return Nothing
         Else
             Return "Failed to Open Port"
@@ -973,7 +976,7 @@ Partial Public Class M5eControl
         If mMercuryComm Is Nothing Then
             mMercuryComm = New MercuryComm()
         Else 'This function will close everything before opening.
-            mMercuryComm.Close()
+            mMercuryComm.Disconnect()
         End If
 
         Dim device As FTDIUSBConnection
@@ -983,14 +986,14 @@ Partial Public Class M5eControl
             For Each TestBaudRate As Integer In BaudRateList
                 ' A new FTDI connection, 8 data bits, no parity and 1 stop bit, is built for each
                 ' baud rate tried.
-                device = New FTDIUSBConnection(DevSerialNumber, TestBaudRate, RenleTro.FTDI.FTDI.Data_Bits.FTDI_8_DATA_BITS, RenleTro.FTDI.FTDI.Parity.FTDI_NONE, RenleTro.FTDI.FTDI.Stop_Bits.FTDI_1_STOP_BIT)
-                mMercuryComm.Open(device)
+                device = New FTDIUSBConnection(DevSerialNumber, TestBaudRate, RenleTro.FTDI.FTDI.Data_Bits.BITS_8, RenleTro.FTDI.FTDI.Parity.NONE, RenleTro.FTDI.FTDI.Stop_Bits.STOP_BITS_1)
+                mMercuryComm.Connect(device)
 
-                If (mMercuryComm.IsOpen()) Then
+                If (mMercuryComm.IsConnected) Then
                     Dim ChipInfo As UInt32 = 0
                     ' The chip ID is read only at the baud rate that opened, and is reported
                     ' before ConnectionStatusChanged.
-                    If (ReadChipId(device.POC, ChipInfo)) Then
+                    If (device.Port.GetChipID(ChipInfo)) Then
                         RaiseEvent ReaderChipIdChange(Me, ChipInfo)
                     End If
                     BaudRate = CUInt(TestBaudRate)
@@ -999,10 +1002,10 @@ Partial Public Class M5eControl
             Next
         End If
 
-        RaiseEvent ConnectionStatusChanged(mMercuryComm.IsOpen())
+        RaiseEvent ConnectionStatusChanged(mMercuryComm.IsConnected)
 
         'Return Nothing if we connected, or an error message if we failed
-        If mMercuryComm.IsOpen() Then
+        If mMercuryComm.IsConnected Then
             Return Nothing
         Else
             Return "Failed to Open Port"
@@ -1017,8 +1020,8 @@ Partial Public Class M5eControl
     Private Function DisconnectFromReader() As Integer
 
         If mMercuryComm IsNot Nothing Then
-            If mMercuryComm.IsOpen() Then
-                mMercuryComm.Close()
+            If mMercuryComm.IsConnected Then
+                mMercuryComm.Disconnect()
             End If
         End If
 
@@ -1045,25 +1048,25 @@ Partial Public Class M5eControl
 
         If Result Then
             ' The same antenna transmits and receives.
-            Result = mMercuryComm.SetAntennaSettings(mAntenna, mAntenna)
+            Result = mMercuryComm.SetSingleTagAntennaPort(mAntenna, mAntenna)
         End If
 
         If Result Then
             'Set the session based on what is configured
-            Result = mMercuryComm.SetGen2Config(ProtocolValue.Session, CByte(&H0), Nothing, CByte(mGen2Session))
+            Result = mMercuryComm.SetProtocolConfiguration(ProtocolValue.Session, CByte(&H0), Nothing, CByte(mGen2Session))
         End If
 
         If (Result) Then
-            Result = mMercuryComm.SetGen2Config(ProtocolValue.Q, CByte(&H1), CByte(4), Nothing)
+            Result = mMercuryComm.SetProtocolConfiguration(ProtocolValue.Q, CByte(&H1), CByte(4), Nothing)
         End If
 
         If Result Then
             'Set the starting target (A or B) based on what is configured
-            Result = mMercuryComm.SetGen2Config(ProtocolValue.Target, CByte(&H2), CByte(0), CByte(mGen2Target))
+            Result = mMercuryComm.SetProtocolConfiguration(ProtocolValue.Target, CByte(&H2), CByte(0), CByte(mGen2Target))
         End If
 
         If Result Then
-            Result = mMercuryComm.SetGen2Config(ProtocolValue.InitialQ, CByte(&H3), Nothing, CByte(4))
+            Result = mMercuryComm.SetProtocolConfiguration(ProtocolValue.InitialQ, CByte(&H3), Nothing, CByte(4))
         End If
 
         Return Result
@@ -1083,20 +1086,20 @@ Partial Public Class M5eControl
 
         Try
 
-            Result = mMercuryComm.IsOpen()
+            Result = mMercuryComm.IsConnected
 
-            Result = mMercuryComm.ReadGen2Tags(WakeupInterval, TagsRead)
+            Result = mMercuryComm.ReadTagMultiple(WakeupInterval, TagsRead)
 
             If Result Then
                 If TagsRead > 0 Then
-                    Result = mMercuryComm.GetTagData(MetaDataFlags.DEFAULT, Results)
+                    Result = mMercuryComm.GetTagsInBuffer(MetaDataFlags.DEFAULT, Results)
                 End If
             End If
 
             'Stop if we have errors
             If Not Result Then
                 ' A failed read whose last error code is 0 is not reported as Faulted.
-                If (mMercuryComm.GetLastErrorCode() <> 0) Then
+                If (mMercuryComm.LastStatusCode <> 0) Then
                     RaiseEvent StatusChange(Me, CtrlState.Faulted)
                 End If
             End If
@@ -1127,7 +1130,7 @@ Partial Public Class M5eControl
         Static ReadAntenna As AntennaSelection = AntennaSelection.Antenna_1
         Dim Filter As SelectFilter
 
-        If (mMercuryComm.GetTemperature(mTempDegreesC)) Then
+        If (mMercuryComm.GetCurrentTemperature(mTempDegreesC)) Then
             Logger.Log(Logger.LogLevel.TRACE, "Reader Temperature: {0} °C", mTempDegreesC)
         End If
 
@@ -1137,23 +1140,23 @@ Partial Public Class M5eControl
 
         Try
 
-            Result = mMercuryComm.IsOpen()
+            Result = mMercuryComm.IsConnected
 
-            Result = mMercuryComm.ReadGen2Tags(ReadAntenna, Filter, 0UI, C1G2.MemoryBank.TID, 0UI, CByte(6), WakeupInterval, TagsRead)
+            Result = mMercuryComm.ReadTagMultipleWithTagFilterWithData(ReadAntenna, Filter, 0UI, C1G2.MemoryBank.TID, 0UI, CByte(6), WakeupInterval, TagsRead)
 
             TotalTagsRead += TagsRead
 
             If (TotalTagsRead > 0) Then
                 ' Batches are fetched until GetTagDataCount reports the buffer empty.
                 Do
-                    Result = mMercuryComm.GetTagData(MetaDataFlags.DEFAULT, TagBatch)
-                    Result = mMercuryComm.GetTagDataCount(TagsInBuffer)
+                    Result = mMercuryComm.GetTagsInBuffer(MetaDataFlags.DEFAULT, TagBatch)
+                    Result = mMercuryComm.GetNumberTagsInBuffer(TagsInBuffer)
                     Results.AddRange(TagBatch)
                 Loop While TagsInBuffer > 0
             End If
 
             'Stop if we have errors
-            If Not Result AndAlso mMercuryComm.GetLastErrorCode() <> 0 Then
+            If Not Result AndAlso mMercuryComm.LastStatusCode <> 0 Then
                 RaiseEvent StatusChange(Me, CtrlState.Faulted)
             End If
 
@@ -1178,9 +1181,9 @@ Partial Public Class M5eControl
             NewEpcData = New UInt16(EpcData.Length) {}
             ErrMsg = Nothing
 
-            Dim PortOpen As Boolean = mMercuryComm.IsOpen()
+            Dim PortOpen As Boolean = mMercuryComm.IsConnected
 
-            If Not mMercuryComm.ReadGen2Tags(CUShort(500), NumTagsFound) Then
+            If Not mMercuryComm.ReadTagMultiple(CUShort(500), NumTagsFound) Then
                 ErrMsg = "Failed to Read Tags"
                 Return False
             End If
@@ -1197,7 +1200,7 @@ Partial Public Class M5eControl
 
             Dim TagInventory As List(Of C1G2.RFIDTag) = Nothing
 
-            If Not mMercuryComm.GetTagData(MetaDataFlags.DEFAULT, TagInventory) Then
+            If Not mMercuryComm.GetTagsInBuffer(MetaDataFlags.DEFAULT, TagInventory) Then
                 ErrMsg = "Failed to Obtain Tag Records"
                 Return False
             End If
@@ -1224,7 +1227,7 @@ Partial Public Class M5eControl
                 NewEpcData(6) = TagInventory(0).EPCWords(5)
             End If
 
-            If Not mMercuryComm.Write(0UI, C1G2.MemoryBank.EPC, 1UI, NewEpcData) Then
+            If Not mMercuryComm.C1G2WriteMemoryBank(1UI, C1G2.MemoryBank.EPC, 0UI, NewEpcData) Then
                 ErrMsg = "Failed to Write EPC to Tag"
                 Return False
             End If
@@ -1255,9 +1258,9 @@ Partial Public Class M5eControl
         Try
             ErrMsg = Nothing
 
-            Dim PortOpen As Boolean = mMercuryComm.IsOpen()
+            Dim PortOpen As Boolean = mMercuryComm.IsConnected
 
-            If Not mMercuryComm.ReadGen2Tags(CUShort(500), NumTagsFound) Then
+            If Not mMercuryComm.ReadTagMultiple(CUShort(500), NumTagsFound) Then
                 ErrMsg = "Failed to Read Tags"
                 Return False
             End If
@@ -1274,7 +1277,7 @@ Partial Public Class M5eControl
 
             Dim TagInventory As List(Of C1G2.RFIDTag) = Nothing
 
-            If Not mMercuryComm.GetTagData(MetaDataFlags.DEFAULT, TagInventory) Then
+            If Not mMercuryComm.GetTagsInBuffer(MetaDataFlags.DEFAULT, TagInventory) Then
                 ErrMsg = "Failed to Obtain Tag Records"
                 Return False
             End If
@@ -1289,7 +1292,7 @@ Partial Public Class M5eControl
                 Return False
             End If
 
-            If Not mMercuryComm.Write(0UI, C1G2.MemoryBank.EPC, 1UI, EPCMem.Words) Then
+            If Not mMercuryComm.C1G2WriteMemoryBank(1UI, C1G2.MemoryBank.EPC, 0UI, EPCMem.Words) Then
                 ErrMsg = "Failed to Write EPC to Tag"
                 Return False
             End If
@@ -1320,9 +1323,9 @@ Partial Public Class M5eControl
             TagKilled = Nothing
             ErrMsg = Nothing
 
-            Dim PortOpen As Boolean = mMercuryComm.IsOpen()
+            Dim PortOpen As Boolean = mMercuryComm.IsConnected
 
-            If Not mMercuryComm.ReadGen2Tags(CUShort(500), NumTagsFound) Then
+            If Not mMercuryComm.ReadTagMultiple(CUShort(500), NumTagsFound) Then
                 ErrMsg = "Failed to Read Tags"
                 Return False
             End If
@@ -1339,7 +1342,7 @@ Partial Public Class M5eControl
 
             Dim TagInventory As List(Of C1G2.RFIDTag) = Nothing
 
-            If Not mMercuryComm.GetTagData(MetaDataFlags.DEFAULT, TagInventory) Then
+            If Not mMercuryComm.GetTagsInBuffer(MetaDataFlags.DEFAULT, TagInventory) Then
                 ErrMsg = "Failed to Obtain Tag Records"
                 Return False
             End If
@@ -1366,13 +1369,13 @@ Partial Public Class M5eControl
             ' tags whose whole EPC matches.
             Filter = New SelectFilter(SelectContents.Whole, True, False, &H20UI, 0US, TagToKillProperties.EPCData)
 
-            If Not mMercuryComm.Write(0UI, C1G2.MemoryBank.RESERVED, 0UI, Filter, KILL_PASSWORD_ARRAY, CUShort(500)) Then
-                ErrMsg = "Failed to Write Kill Password, Error Code: " & mMercuryComm.GetLastErrorCode()
+            If Not mMercuryComm.C1G2WriteMemoryBank(0UI, C1G2.MemoryBank.RESERVED, 0UI, Filter, KILL_PASSWORD_ARRAY, CUShort(500)) Then
+                ErrMsg = "Failed to Write Kill Password, Error Code: " & mMercuryComm.LastStatusCode
                 Return False
             End If
 
-            If Not mMercuryComm.KillGen2Tag(KILL_PASSWORD, Filter) Then
-                ErrMsg = "Failed to Kill Tag, Error Code: " & mMercuryComm.GetLastErrorCode()
+            If Not mMercuryComm.C1G2KillTag(KILL_PASSWORD, Filter) Then
+                ErrMsg = "Failed to Kill Tag, Error Code: " & mMercuryComm.LastStatusCode
                 Return False
             End If
 
@@ -1411,16 +1414,16 @@ Partial Public Class M5eControl
 
         Try
 
-            Result = mMercuryComm.IsOpen()
+            Result = mMercuryComm.IsConnected
 
-            Result = mMercuryComm.ReadGen2Tags(AntennaSelection.Antenna_1, C1G2.MemoryBank.EPC, 0UI, CByte(0), CUShort(700), TagsRead)
+            Result = mMercuryComm.ReadTagMultipleWithData(AntennaSelection.Antenna_1, C1G2.MemoryBank.TID, 0UI, CByte(6), CUShort(700), TagsRead)
 
             TotalTagsRead += TagsRead
 
             If TotalTagsRead > 0 Then
                 ' Batches are fetched until GetTagDataCount reports the buffer empty.
                 Do
-                    Result = mMercuryComm.GetTagData(MetaDataFlags.DEFAULT, TagBatch)
+                    Result = mMercuryComm.GetTagsInBuffer(MetaDataFlags.DEFAULT, TagBatch)
 
                     For Each BatchTag As C1G2.RFIDTag In TagBatch
                         ' Tags failing IsValidTagData are neither reported nor written.
@@ -1429,13 +1432,13 @@ Partial Public Class M5eControl
                         End If
                     Next
 
-                    Result = mMercuryComm.GetTagDataCount(TagsInBuffer)
+                    Result = mMercuryComm.GetNumberTagsInBuffer(TagsInBuffer)
                 Loop While TagsInBuffer > 0
             End If
 
             'Stop if we have errors
             If Not Result Then
-                If (mMercuryComm.GetLastErrorCode() <> 0) Then
+                If (mMercuryComm.LastStatusCode <> 0) Then
                     RaiseEvent StatusChange(Me, CtrlState.Faulted)
                 End If
             End If
@@ -1456,7 +1459,7 @@ Partial Public Class M5eControl
         ErrMsg = Nothing
 
         For Each Tag As C1G2.RFIDTag In Results
-            If Not mMassTagMgr.TagExists(Tag.GetUniqueTagId()) Then
+            If Not mMassTagMgr.ContainsKey(Tag.GetUniqueTagId()) Then
                 ' Each new tag takes its expected EPC from mMassTagMgr.GetNextTagValue.
                 Dim NewTagRecord As TagRecord = New TagRecord(Tag, GetValidTagProperties())
 
@@ -1476,9 +1479,9 @@ Partial Public Class M5eControl
 
                 FireMassTagRead(NewTagRecord)
 
-                mMassTagMgr.UpdateTagRecord(NewTagRecord)
+                mMassTagMgr.UpsertTagRecord(NewTagRecord)
             Else
-                Dim TagInList As TagRecord = mMassTagMgr.GetTagRecord(Tag.GetUniqueTagId())
+                Dim TagInList As TagRecord = mMassTagMgr.Item(Tag.GetUniqueTagId())
                 Select Case TagInList.Status
                     Case TagRecord.TagStatus.Error_WriteError
                         ' Continue For also skips UpdateTagRecord, so Error_WriteError records
@@ -1511,16 +1514,21 @@ Partial Public Class M5eControl
                         End If
 
                 End Select
-                mMassTagMgr.UpdateTagRecord(TagInList)
+                mMassTagMgr.UpsertTagRecord(TagInList)
             End If
         Next
     End Sub
+
+    ''' <summary>A mass-clear tag counts only when its TID came back with it.</summary>
+    Private Function IsValidTagData(TagData As UInt16()) As Boolean
+        Return TagData IsNot Nothing AndAlso TagData.Length > 0
+    End Function
 
     Private Function GetValidTagProperties() As C1G2.RFIDTag
         Dim TagProperties As C1G2.RFIDTag = New C1G2.RFIDTag()
 
         ' The next value is a hex string parsed into bytes.
-        TagProperties.EPCData = mMassTagMgr.GetNextTagValue(True).ParseHex8()
+        TagProperties.EPCData = mMassTagMgr.GetNextTagId().AsString("", "").ParseHex8()
 
         Return TagProperties
     End Function
@@ -1532,15 +1540,15 @@ Partial Public Class M5eControl
         Try
             ErrMsg = Nothing
 
-            mMercuryComm.IsOpen()
+            Dim PortOpen As Boolean = mMercuryComm.IsConnected
 
             ' A whole-EPC select on FilterData, so only a tag whose EPC equals it is written.
             Dim Filter As New SelectFilter(SelectContents.Whole, True, False, &H20UI, 0US, FilterData)
 
-            Result = mMercuryComm.Write(0UI, C1G2.MemoryBank.EPC, 2UI, Filter, WriteData, CUShort(500))
+            Result = mMercuryComm.C1G2WriteMemoryBank(2UI, C1G2.MemoryBank.EPC, 0UI, Filter, WriteData, CUShort(500))
 
             If Not Result Then
-                ErrMsg = mMercuryComm.GetLastErrorMessage()
+                ErrMsg = mMercuryComm.LastStatusMessage
             End If
 
         Catch ex As Exception
@@ -1556,10 +1564,10 @@ Partial Public Class M5eControl
     End Function
 
     Private Sub UpdateReaderInformation()
-        If Not mMercuryComm.IsOpen() Then
+        If Not mMercuryComm.IsConnected Then
             RaiseEvent StatusChange(Me, CtrlState.Faulted)
         Else
-            RaiseEvent ReaderInformationChange(Me, mMercuryComm.CachedReaderInfo, mReaderSerialNumber)
+            RaiseEvent ReaderInformationChange(Me, mMercuryComm.ReaderInfo, mReaderSerialNumber)
         End If
     End Sub
 
@@ -1613,18 +1621,18 @@ Partial Public Class M5eControl
         Try
 
             For Each TestBaudRate As Integer In BaudRateList
-                TestMC.Open(ComPort, TestBaudRate)
+                TestMC.Connect(ComPort, TestBaudRate)
 
-                If TestMC.IsOpen() Then
+                If TestMC.IsConnected Then
                     BaudRate = TestBaudRate
                     Exit For
                 End If
             Next
 
-            fResult = TestMC.IsOpen()
+            fResult = TestMC.IsConnected
 
             'Free up the comport
-            TestMC.Close()
+            TestMC.Disconnect()
             TestMC = Nothing
 
         Catch ex As Exception

@@ -14,7 +14,7 @@ Public Class frmSearch
 
     Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
         MyBase.OnFormClosing(e)
-        If m_reader IsNot Nothing Then m_reader.Close()
+        If m_reader IsNot Nothing Then m_reader.Stop(1000)
     End Sub
 
     Private Sub ReaderSearch()
@@ -23,20 +23,20 @@ Public Class frmSearch
         End If
 
         m_reader = New M5eControl()
-        m_reader.Power = CInt(nudTXPower.Value)
-        m_reader.PortName = m_readerLastname
-        m_reader.AddConnectionStatusChangedObserver(AddressOf ConnectionStatusChanged)
-        m_reader.AddRFIDTagsReadObserver(AddressOf tagFound_handler)
-        m_reader.Connect()
+        m_reader.TxPower = CInt(nudTXPower.Value)
+        m_reader.SerialNumber = m_readerLastname
+        AddHandler m_reader.ConnectionStatusChanged, AddressOf ConnectionStatusChanged
+        AddHandler m_reader.RFIDTagsRead, AddressOf tagFound_handler
+        m_reader.Start()
     End Sub
 
     Private Sub ReaderDisconnect()
         If m_reader Is Nothing Then Exit Sub
         ' Observers are detached before disconnecting so that a late status callback does not
         ' reach ConnectionStatusChanged after m_reader is set to Nothing.
-        m_reader.RemoveRFIDTagsReadObserver(AddressOf tagFound_handler)
-        m_reader.RemoveConnectionStatusChangedObserver(AddressOf ConnectionStatusChanged)
-        Dim disposed = m_reader.Disconnect(500)
+        RemoveHandler m_reader.RFIDTagsRead, AddressOf tagFound_handler
+        RemoveHandler m_reader.ConnectionStatusChanged, AddressOf ConnectionStatusChanged
+        Dim disposed = m_reader.Stop(500)
         m_reader = Nothing
     End Sub
 
@@ -52,9 +52,9 @@ Public Class frmSearch
             ' The reader's own power range replaces the designer's 5..30 limits. If the current
             ' value falls outside it, the control clamps it, and ValueChanged pushes the new power
             ' to the reader.
-            nudTXPower.Minimum = m_reader.MinRFPower
-            nudTXPower.Maximum = m_reader.MaxRFPower
-            m_reader.StopReading(0)
+            nudTXPower.Minimum = m_reader.MinTxPower_dBm
+            nudTXPower.Maximum = m_reader.MaxTxPower_dBm
+            m_reader.StartReadTag(Threading.Timeout.Infinite)
         End If
     End Sub
 
@@ -68,9 +68,9 @@ Public Class frmSearch
         Dim allowSort = True
         For Each tag As RFIDTag In tags
             Dim index As Integer = -1 'mark that we haven't added this tag.
-            index = dgvTagList.Rows.Add(New String() {tag.EPC_GID, tag.RSSI.ToString})
+            index = dgvTagList.Rows.Add(New String() {tag.EPCString, tag.RSSI.ToString})
 
-            If tag.EPC_GID = m_tagFilter Then
+            If tag.EPCString = m_tagFilter Then
                 dgvTagList.Rows(index).Selected = True
                 allowSort = False
             Else
@@ -89,7 +89,7 @@ Public Class frmSearch
         ' Polling stops while a search runs. After a successful find it stays off, and only a
         ' failed find re-arms the timer.
         tmrCheckForReader.Enabled = False
-        If M5eControl.FindReader(m_readerLastname) Then
+        If M5eControl.DetectUSBReader(m_readerLastname) Then
             ReaderSearch()
             Exit Sub
         End If
@@ -118,7 +118,7 @@ Public Class frmSearch
 
     Private Sub nudTXPower_ValueChanged(sender As Object, e As EventArgs) Handles nudTXPower.ValueChanged
         If m_reader IsNot Nothing Then
-            m_reader.Power = CInt(nudTXPower.Value)
+            m_reader.TxPower = CInt(nudTXPower.Value)
         End If
     End Sub
 

@@ -108,11 +108,9 @@ Public Module FTDI
         Return StatusCode.OK
     End Function
 
-    ''' <summary>Serial numbers of the attached devices; empty when there are none.</summary>
+    ''' <summary>The serial ports of this machine (COMn, or /dev/tty* under Linux); empty when there are none.</summary>
     Public Function GetPorts() As String()
-        Dim devices As List(Of DeviceInfo) = Nothing
-        FTDIUSBPort.GetDeviceList(devices)
-        Return devices.Select(Function(d) d.SerialNumber).ToArray()
+        Return IO.Ports.SerialPort.GetPortNames()
     End Function
 
     Private Function AnsiText(bytes As Byte()) As String
