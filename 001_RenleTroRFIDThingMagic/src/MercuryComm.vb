@@ -1861,6 +1861,7 @@ Public Class MercuryComm
             ' Any length mismatch leaves SerialNumber as Nothing and returns False.
             If Payload.Length = SerialLen + 1 Then
                 SerialNumber = Text.Encoding.ASCII.GetString(ArrayEx.GetSubset(Of Byte)(Payload, 1, SerialLen))
+                If mReaderInformation IsNot Nothing Then mReaderInformation.ReaderSerialNumber = SerialNumber
                 RtnVal = True
             End If
         Else

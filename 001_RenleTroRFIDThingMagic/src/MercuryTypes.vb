@@ -116,6 +116,14 @@ Public Enum BootLoaderCommands As UInt32
     BOOT_WRITE_FLASH = WriteFlashSectorCmd.Code
 End Enum
 
+''' <summary>Reader models by the hardware code of the version reply.</summary>
+Public Enum HardwareVersions As UInt32
+    G500 = &H200UI
+    G500M = &H210UI
+    SB07 = &H220UI
+    SB07M = &H230UI
+End Enum
+
 Public Enum FlashMemorySector As Byte
     BOOT_FIRMWARE_OR_BOOT_BOOTLOADER_A_OR_B_OR_BOOT_APP = 1
     APP = 2
@@ -218,6 +226,8 @@ Public Class ReaderInformation
     Public Property ApplicationFWDate As Date
     Public Property ApplicationFWVersion As UInt32
     Public Property SupportedProtocols As UInt32
+    ''' <summary>The serial number the module reported after its version.</summary>
+    Public Property ReaderSerialNumber As String
 
     ''' <summary>The firmware version as dotted hex, e.g. 01.07.05.03.</summary>
     Public Function AsAppVersion() As String

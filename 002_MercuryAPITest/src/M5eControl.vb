@@ -35,6 +35,7 @@ Partial Public Class M5eControl
     Protected mMercuryComm As New MercuryComm
     Protected mReaderSerialNumber As String
 
+    Protected mBaudRate As UInt32
     Protected mComPort As String = ""
     Protected mSerialNumber As String = ""
     Protected mAntenna As Antennas = Antennas.Antenna_1
@@ -246,6 +247,19 @@ Partial Public Class M5eControl
             Return If(mMercuryComm Is Nothing, False, mMercuryComm.IsConnected)
         End Get
     End Property
+
+    ''' <summary>The line rate the reader answered at on the last connect.</summary>
+    Public ReadOnly Property BaudRate As UInt32
+        Get
+            Return mBaudRate
+        End Get
+    End Property
+
+    ''' <summary>True when the reader is connected and answers a temperature query.</summary>
+    Public Function IsReaderResponding(Timeout_ms As Integer) As Boolean
+        Dim Temperature As Byte
+        Return IsConnected AndAlso mMercuryComm.GetCurrentTemperature(Temperature)
+    End Function
 
     Public ReadOnly Property IsIdle() As Boolean
         Get
@@ -889,6 +903,7 @@ Partial Public Class M5eControl
         End If
 
         'We are connected, configure the reader.
+        mBaudRate = BaudRate
         Result = False
 
         ' Each configuration step runs only if the previous one succeeded. The first failure skips

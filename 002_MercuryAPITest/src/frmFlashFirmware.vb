@@ -29,7 +29,7 @@ Public Class frmFlashFirmware
 
         ' Returns Nothing when the driver call fails, when no devices are present, or when none
         ' matches either ID.
-        If DriverAPI.GetNumDevs(deviceCnt) Then
+        If FTDIUSBPort.GetNumberAttachedDevices(deviceCnt, ftdiStatus) Then
             Console.WriteLine("FTDI DeviceCount: " & deviceCnt.ToString)
             Console.WriteLine("")
         Else
@@ -41,7 +41,7 @@ Public Class frmFlashFirmware
             Return Nothing
         Else
             deviceList = Nothing
-            If DriverAPI.GetDevInfoList(deviceList) AndAlso deviceList.Count > 0 Then
+            If FTDIUSBPort.GetDeviceList(deviceList, ftdiStatus) AndAlso deviceList.Count > 0 Then
                 For Each device As FTDI.DeviceInfo In deviceList
                     ' When several devices match, the serial number of the last one in the list is
                     ' returned.
@@ -92,6 +92,11 @@ Public Class frmFlashFirmware
         End If
     End Sub
 
+    ''' <summary>Stops the reader's worker, which disconnects the reader.</summary>
+    Private Sub ReleaseReader(manager As M5eControl)
+        manager.Stop(3000)
+    End Sub
+
     Private Sub tmrFindReader_Tick(sender As Object, e As EventArgs) Handles tmrFindReader.Tick
         ' The timer is stopped for the whole search so a slow scan cannot overlap the next tick.
         ' It is restarted only when nothing was found, so searching repeats each interval until a
@@ -102,7 +107,7 @@ Public Class frmFlashFirmware
         Dim deviceList As List(Of FTDI.DeviceInfo) = Nothing
         Dim ftdiStatus As FTDI.StatusCode = FTDI.StatusCode.OK
         Dim device As FTDI.DeviceInfo
-        If DriverAPI.GetDevInfoList(deviceList, ftdiStatus) Then
+        If FTDIUSBPort.GetDeviceList(deviceList, ftdiStatus) Then
             For Each device In deviceList
                 ' Every matching device is handed to ConnectUsbReader, and readerFound stays True
                 ' once any match is seen.
@@ -117,7 +122,7 @@ Public Class frmFlashFirmware
         ' precedence.
         If Not readerFound Then
             For Each portName As String In mReadersArray
-                If M5eControl.FindReaderOnPort(portName, baudRate) Then
+                If M5eControl.DetectReader(portName, baudRate) Then
                     ConnectSerialReader(portName)
                     readerFound = True
                 End If
@@ -142,9 +147,9 @@ Public Class frmFlashFirmware
                 ReaderStatus.Text = "Reader is not responding"
             End If
         Else
-            mRdrMgr.UsbSerialNumber = serialNumber
+            mRdrMgr.SerialNumber = serialNumber
             mRdrMgr.Antenna = Antennas.Antenna1
-            mRdrMgr.Connect()
+            mRdrMgr.Start()
         End If
     End Sub
 
@@ -158,9 +163,9 @@ Public Class frmFlashFirmware
                 ReaderStatus.Text = "Reader is not responding"
             End If
         Else
-            mRdrMgr.PortName = portName
+            mRdrMgr.ComPort = portName
             mRdrMgr.Antenna = Antennas.Antenna1
-            mRdrMgr.Connect()
+            mRdrMgr.Start()
         End If
     End Sub
 
@@ -181,7 +186,7 @@ Public Class frmFlashFirmware
             ElseIf IsConnected Then
                 ReaderStatus.Text = "Connected"
                 mIsRG950ConnectedToSlot = True
-                Log(LogLevel.Error, "Connected reader = {0}, {1}", mRdrMgr.PortName, mRdrMgr.BaudRate)
+                Log(LogLevel.Error, "Connected reader = {0}, {1}", mRdrMgr.ComPort, mRdrMgr.BaudRate)
             Else
                 Log(LogLevel.Error, "RG950 is connected to USB and disconnected from serial port and readerManger durring init")
                 ReaderStatus.Text = "Disconnected"
@@ -191,7 +196,7 @@ Public Class frmFlashFirmware
         End Try
     End Sub
 
-    Private Sub Manager_FlashingFirmwareStatus(ByVal statusPercent As Integer, ByVal statusMsg As String) Handles mRdrMgr.FlashingFirmwareStatus
+    Private Sub Manager_FlashingFirmwareStatus(ByVal statusPercent As Integer, ByVal statusMsg As String) Handles mRdrMgr.FlashingFWStatus
         If InvokeRequired() Then
             BeginInvoke(New M5eControl.FlashingFWStatuseDelegate(AddressOf Manager_FlashingFirmwareStatus), statusPercent, statusMsg)
             Return
@@ -209,7 +214,7 @@ Public Class frmFlashFirmware
             If InvokeRequired Then
                 Dim asyncResult As IAsyncResult = BeginInvoke(New M5eControl.ReaderInformationChangeDelegate(AddressOf Manager_ReaderInformationChange), readerObj, readerInfo, portName)
             Else
-                Log(LogLevel.Error, "readerObj.PortName = {0} readerInfo.ReaderSerialNumber = {1}", readerObj.PortName, readerInfo.ReaderSerialNumber)
+                Log(LogLevel.Error, "readerObj.ComPort = {0} readerInfo.ReaderSerialNumber = {1}", readerObj.ComPort, readerInfo.ReaderSerialNumber)
 
                 ' All rows are cleared first so that only the row for the model just reported
                 ' stays highlighted.
@@ -223,7 +228,7 @@ Public Class frmFlashFirmware
                 Dim tempLabel, tempFwLabel As Label
                 Dim rdrFwVersion As Version = readerInfo.FirmwareVersion
                 ' The USB serial number is shown when the reader has no port name.
-                tsslFW.Text = String.Format("Connected to: {0}-[{1}]", CStr(IIf(String.IsNullOrEmpty(readerObj.PortName), readerObj.UsbSerialNumber, readerObj.PortName)), rdrFwVersion.ToString)
+                tsslFW.Text = String.Format("Connected to: {0}-[{1}]", CStr(IIf(String.IsNullOrEmpty(readerObj.ComPort), readerObj.SerialNumber, readerObj.ComPort)), rdrFwVersion.ToString)
                 ' The model is kept for btnFlashFirmware_Click, which must group the models the
                 ' same way as the Select below so the image matches the minimum shown.
                 rdrModel = CType(readerInfo.HardwareVersion, HardwareVersions)
@@ -283,17 +288,17 @@ Public Class frmFlashFirmware
         End Try
     End Sub
 
-    Private Sub Manager_StatusChanged(ByVal readerObj As M5eControl, ByVal state As M5eControl.CtrlState) Handles mRdrMgr.StatusChanged
+    Private Sub Manager_StatusChanged(ByVal readerObj As M5eControl, ByVal state As M5eControl.CtrlState) Handles mRdrMgr.StatusChange
         Try
             If InvokeRequired Then
                 BeginInvoke(New M5eControl.StatusChangeDelegate(AddressOf Manager_StatusChanged), readerObj, state)
             Else
                 Select Case state
-                    Case M5eControl.CtrlState.Open
+                    Case M5eControl.CtrlState.Initializing
                         ReaderStatus.Text = "Connecting to RG950..."
-                    Case M5eControl.CtrlState.Connected
+                    Case M5eControl.CtrlState.Idle
                         ReaderStatus.Text = "Connected to RG950..."
-                    Case M5eControl.CtrlState.Error
+                    Case M5eControl.CtrlState.Faulted
                         ReaderStatus.Text = "Connection Error to RG950..."
                         ' After a connection error the button stays disabled until a later check
                         ' enables it again.

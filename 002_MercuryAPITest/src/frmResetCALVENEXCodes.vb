@@ -25,7 +25,7 @@ Public Class frmResetCALVENEXCodes
         lbStatus.Items.Add("Searching for reader...")
         tsslFW.Text = "FW: -"
 
-        RenleTro.Logger.LogMessage(RenleTro.Logger.LogLevel.Debug, String.Format("Entered {0}.",
+        RenleTro.Logger.Log(RenleTro.Logger.LogLevel.Debug, String.Format("Entered {0}.",
                                        System.Reflection.MethodInfo.GetCurrentMethod.Name))
 
         'Initialize the FTDI serials:
@@ -85,15 +85,15 @@ Public Class frmResetCALVENEXCodes
         ' The timer stays off while this search connects and reads. It is re-enabled below only
         ' when no listed programmer was matched, so polling stops once one is found.
         tmrFindReader.Enabled = False
-        RenleTro.Logger.LogMessage(RenleTro.Logger.LogLevel.Debug, "Searching for FTDI devices.")
+        RenleTro.Logger.Log(RenleTro.Logger.LogLevel.Debug, "Searching for FTDI devices.")
 
-        Dim blnProgFound As Boolean = True
+        Dim blnProgFound As Boolean = False
 
         Dim ftListProg As List(Of FTDI.DeviceInfo) = Nothing
         Dim ftStatusProg As FTDI.StatusCode
 
         'First, get the FTDI ports:
-        If (RenleTro.FTDI.FTDI.GetListofFTDIDevices(ftListProg, ftStatusProg)) Then
+        If (FTDIUSBPort.GetDeviceList(ftListProg, ftStatusProg)) Then
             For Each ftUSBPortProg As RenleTro.FTDI.FTDI.DeviceInfo In ftListProg
                 ' Only devices with this ID are checked against the serial list. All others are
                 ' ignored.
@@ -118,7 +118,7 @@ Public Class frmResetCALVENEXCodes
             Next
         End If
 
-        RenleTro.Logger.LogMessage(RenleTro.Logger.LogLevel.Debug, "Reader found: {0}", blnProgFound.ToString())
+        RenleTro.Logger.Log(RenleTro.Logger.LogLevel.Debug, "Reader found: {0}", blnProgFound.ToString())
 
         If Not blnProgFound Then 'bld104c - when it's found, stop the timer. 
             tmrFindReader.Enabled = True
@@ -137,15 +137,15 @@ Public Class frmResetCALVENEXCodes
             Exit Sub
         End If
 
-        'Add the device count.
-        Call FTUSBConn.Port.GetNumDevices(intBuffSize)
+        'Size the buffer from the bytes queued.
+        intBuffSize = CUInt(FTUSBConn.Port.BytesToRead)
         lbStatus.Items.Add(String.Format("Buffer size: {0}", intBuffSize.ToString()))
 
         ' A VB array bound is the last index, so the buffer holds exactly intBuffSize bytes.
         Dim arrBuffer(CInt(intBuffSize - 1)) As Byte
         Dim intBytesRead As UInteger = 0
-        Dim blnRead As Boolean = FTUSBConn.Port.Read(arrBuffer, intBytesRead)
-        RenleTro.Logger.LogMessage(RenleTro.Logger.LogLevel.Debug,
+        Dim blnRead As Boolean = FTUSBConn.Port.Read(arrBuffer, 0, arrBuffer.Length) > 0
+        RenleTro.Logger.Log(RenleTro.Logger.LogLevel.Debug,
                                        String.Format("Read: {0}", RenleTro.Utility.ArrayEx.AsString(arrBuffer, "0", "")))
 
         Dim intIndexNumber As Integer = lbStatus.Items.Add(String.Format("Reader FW: {0}",
@@ -199,7 +199,8 @@ Public Class frmResetCALVENEXCodes
 
             Dim ftPort As RenleTro.FTDI.FTDIUSBPort = FTUSBConn.Port
             Dim arrCommand() As Byte = System.Text.Encoding.ASCII.GetBytes(strCommand)
-            If ftPort.Write(arrCommand) Then
+            ftPort.Write(arrCommand, 0, arrCommand.Length)
+            If ftPort.LastStatusCode = FTDI.StatusCode.OK Then
                 Dim intIndexNumber As Integer = lbStatus.Items.Add("Code written to reader.")
                 Exit Sub
             End If

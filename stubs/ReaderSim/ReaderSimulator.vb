@@ -116,6 +116,8 @@ Public Class ReaderSimulator
     Private ReadOnly mLock As New Object
 
     Public Property SerialNumber As String = "SIM00001"
+    Public Property HardwareVersion As UInteger = &H230UI
+    Public Property FirmwareVersion As UInteger = &H1070503UI
     Public Property Program As Byte = APP
     Public Property BaudRate As Integer = 115200
     Public Property Region As Byte = 1
@@ -353,7 +355,7 @@ Public Class ReaderSimulator
         Try
             Select Case op
                 Case &H3 ' version
-                    o.U32(&H12060400UI) : o.U32(&H230UI) : o.U32(&H20120315UI) : o.U32(&H1070503UI) : o.U32(&H10UI)
+                    o.U32(&H12060400UI) : o.U32(HardwareVersion) : o.U32(&H20120315UI) : o.U32(FirmwareVersion) : o.U32(&H10UI)
                 Case &HC : o.U8(Program)
                 Case &H4 : Program = APP
                 Case &H9 : Program = BOOTLOADER
@@ -386,7 +388,7 @@ Public Class ReaderSimulator
                     If d(1) = 1 Then
                         o.U8(SerialNumber.Length) : o.AddRange(Text.Encoding.ASCII.GetBytes(SerialNumber))
                     Else
-                        o.U32(&H230UI)
+                        o.U32(HardwareVersion)
                     End If
                 Case &H72 : o.U8(31)
                 Case &H67 : o.U8(Region)
@@ -546,10 +548,16 @@ Public Class ReaderSimulator
 End Class
 
 Module Program
-    ''' <summary>ReaderSim.exe PORT TAGFILE [SERIAL]</summary>
+    ''' <summary>ReaderSim.exe PORT TAGFILE [SERIAL], or ReaderSim.exe --programmer PORT [FIRMWARE-TEXT]</summary>
     Sub Main(args As String())
+        If args.Length >= 2 AndAlso args(0) = "--programmer" Then
+            Dim programmer As New ProgrammerSimulator()
+            If args.Length > 2 Then programmer.FirmwareText = args(2)
+            Console.WriteLine("Programmer stand-in listening on 127.0.0.1:{0}", programmer.Start(Integer.Parse(args(1))))
+            Thread.Sleep(Timeout.Infinite)
+        End If
         If args.Length < 2 Then
-            Console.Error.WriteLine("usage: ReaderSim.exe PORT TAGFILE [SERIAL]")
+            Console.Error.WriteLine("usage: ReaderSim.exe PORT TAGFILE [SERIAL] | ReaderSim.exe --programmer PORT [FIRMWARE-TEXT]")
             Environment.Exit(2)
         End If
         Dim sim As New ReaderSimulator(args(1))

@@ -12,6 +12,7 @@
  * Build: gcc -shared -fPIC -O2 -o libftd2xx.so ftd2xx.c -lpthread
  */
 #include <arpa/inet.h>
+#include <poll.h>
 #include <pthread.h>
 #include <stdint.h>
 #include <stdlib.h>
@@ -100,6 +101,15 @@ FT_STATUS FT_OpenEx(void *arg, uint32_t how, void **handle) {
     dev.head = dev.count = 0;
     dev.open = 1;
     pthread_create(&dev.reader, NULL, read_loop, NULL);
+    /* A device that talks as soon as it is opened has its first bytes queued by the time the host asks. */
+    for (int i = 0; i < 20; i++) {
+        pthread_mutex_lock(&dev.lock);
+        uint32_t queued = dev.count;
+        pthread_mutex_unlock(&dev.lock);
+        if (queued) break;
+        struct pollfd p = { .fd = fd, .events = POLLIN };
+        if (poll(&p, 1, 10) > 0 && !(p.revents & POLLIN)) break;
+    }
     *handle = &dev;
     return FT_OK;
 }

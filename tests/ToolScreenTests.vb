@@ -1,0 +1,61 @@
+Imports System.Threading
+Imports MercuryAPITest
+Imports Xunit
+
+Public Class ToolScreenTests
+
+    ''' <summary>Pumps the form's messages until the condition holds or the time is up.</summary>
+    Public Shared Function WaitFor(condition As Func(Of Boolean), Optional timeout_ms As Integer = 10000) As Boolean
+        Dim deadline = DateTime.UtcNow.AddMilliseconds(timeout_ms)
+        While Not condition()
+            If DateTime.UtcNow > deadline Then Return False
+            Windows.Forms.Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+        Return True
+    End Function
+
+    <Fact>
+    Public Sub ResetCodesSendsTheDatedCodeAndNothingOutOfRange()
+        Dim programmer As New ReaderSim.ProgrammerSimulator() With {.FirmwareText = "PROG FW 2.3"}
+        Dim port = programmer.Start(0)
+        Using plug = FtdiTests.Device(port, "FT2KQ7K7", 16383), form As New frmResetCALVENEXCodes()
+            form.Show()
+            Assert.True(WaitFor(Function() form.pnlResetCode.Enabled))
+            Assert.Contains("Reader FW: PROG FW 2.3", form.lbStatus.Items.Cast(Of String)())
+            form.txtStartingSN.Text = "16384"
+            form.btnResetCodes.PerformClick()
+            form.txtStartingSN.Text = "1"
+            form.btnResetCodes.PerformClick()
+            Assert.True(WaitFor(Function() programmer.Commands.Count > 0))
+            Thread.Sleep(200)
+            Assert.Equal({"CALVENEX,105," & Now.ToString("yyyy-MM-dd") & ",0"}, programmer.Commands)
+            form.Close()
+        End Using
+        programmer.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub FlashFirmwareWritesTheWholeImageToTheReader()
+        Using usb As New UsbReader(ProgramTests.Tag1)
+            Dim manager As New M5eControl() With {.SerialNumber = UsbReader.Serial}
+            Dim done As New ManualResetEvent(False)
+            AddHandler manager.FlashingFWStatus, Sub(percent, message) If percent = 100 Then done.Set()
+            manager.Start()
+            Dim payload = Enumerable.Range(0, 1000).Select(Function(i) CByte(i Mod 251)).ToArray()
+            Dim image As New IO.MemoryStream()
+            Dim header As New RenleTro.Utility.ByteWriter()
+            header.WriteUInt64(&HFFFFFFFFFFFFFFFFUL)
+            header.WriteUInt32(0UI)
+            header.WriteUInt32(CUInt(payload.Length))
+            image.Write(header.ToArray(), 0, 16)
+            image.Write(payload, 0, payload.Length)
+            image.Position = 0
+            manager.FlashFirmware(image)
+            Assert.True(done.WaitOne(20000))
+            Dim flash = usb.Field.Sim.Flash(RenleTro.RFID.ThingMagic.FlashMemorySector.APP)
+            Assert.Equal(payload, flash.Skip(&H100).ToArray())
+            manager.Stop(5000)
+        End Using
+    End Sub
+End Class
