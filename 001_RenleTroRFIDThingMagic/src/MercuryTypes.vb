@@ -105,9 +105,15 @@ Public Enum ProgramCodes As Byte
     APP = &H12
 End Enum
 
+''' <summary>Operating regions as this program numbers them (NONE: not loaded yet).</summary>
 Public Enum RegionCodes As Byte
     NONE = 0
-    URY1 = 1
+    FCC = 1
+    PRC = 6
+    EU3 = 8
+    TH = &H10
+    URY1 = &H11
+    VN = &H12
 End Enum
 
 ''' <summary>Bootloader commands named by the flashing caller: the opcodes that carry them.</summary>
@@ -377,9 +383,26 @@ Namespace C1G2
             End Get
         End Property
 
+        ''' <summary>The embedded data read with the tag, as hex.</summary>
+        Public ReadOnly Property EmbeddedData As String
+            Get
+                Return If(TagData Is Nothing, "", String.Concat(TagData.Select(Function(v) v.ToString("X4"))))
+            End Get
+        End Property
+
+        Public ReadOnly Property Antenna As Byte
+            Get
+                Return AntennaID
+            End Get
+        End Property
+
+        Public Overrides Function ToString() As String
+            Return EPCString
+        End Function
+
         ''' <summary>The tag's TID when it was read with the tag, otherwise its EPC.</summary>
         Public Function GetUniqueTagId() As String
-            If TagData IsNot Nothing AndAlso TagData.Length > 0 Then Return String.Concat(TagData.Select(Function(v) v.ToString("X4")))
+            If TagData IsNot Nothing AndAlso TagData.Length > 0 Then Return EmbeddedData
             Return EPCString
         End Function
     End Class

@@ -261,6 +261,18 @@ Partial Public Class M5eControl
         Return IsConnected AndAlso mMercuryComm.GetCurrentTemperature(Temperature)
     End Function
 
+    Public ReadOnly Property IsReading As Boolean
+        Get
+            Return mPollReaderEvent.WaitOne(0)
+        End Get
+    End Property
+
+    Public ReadOnly Property IsWriting As Boolean
+        Get
+            Return mWriteTagEvent.WaitOne(0)
+        End Get
+    End Property
+
     Public ReadOnly Property IsIdle() As Boolean
         Get
             Return mIsIdle
@@ -832,7 +844,7 @@ Partial Public Class M5eControl
 
             Case CtrlEventId.MassTagClearStop
                 mMassTagClearEvent.Reset()
-                SetState(CtrlState.Stopped)
+                SetState(CtrlState.Idle)
                 mIsIdle = True
                 mMassTagClearStopped.Set()
 
@@ -911,7 +923,8 @@ Partial Public Class M5eControl
         If (mMercuryComm.IsConnected) Then
             Result = mMercuryComm.SetCurrentTagProtocol(&H5US)
 
-            Dim RegionRead As Boolean = mMercuryComm.GetCurrentRegion(mOperatingRegion)
+            Dim ReaderRegion As RegionCodes
+            Dim RegionRead As Boolean = mMercuryComm.GetCurrentRegion(ReaderRegion)
 
             If Result Then
                 Result = mMercuryComm.SetCurrentRegion(mOperatingRegion)

@@ -1,6 +1,193 @@
 Partial Class frmInitialize
     Inherits System.Windows.Forms.Form
 
+    Friend WithEvents cbAutoIncrement As System.Windows.Forms.CheckBox
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ReaderStatus As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblTags As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblSlots As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblEPCCRCErrors As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblResponseCRCErrors As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblCollisions As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblRounds As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents btnInventory As System.Windows.Forms.Button
+    Friend WithEvents lstTagList As System.Windows.Forms.ListBox
+    Friend WithEvents StatusTimer As System.Windows.Forms.Timer
+    Friend WithEvents BackColorTimer As System.Windows.Forms.Timer
+    Friend WithEvents cboPort As System.Windows.Forms.ComboBox
+    Friend WithEvents btnConnect As System.Windows.Forms.Button
+    Friend WithEvents txtTagID As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents btnWriteID As System.Windows.Forms.Button
+    Friend WithEvents lblReaderStatus As System.Windows.Forms.Label
+    Friend WithEvents btnRescan As System.Windows.Forms.Button
+    Friend WithEvents btnReload As System.Windows.Forms.Button
+    Friend WithEvents btnInventoryWTID As System.Windows.Forms.Button
+    Friend WithEvents cb128bit As System.Windows.Forms.CheckBox
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnKillSelectedTag As Button
+    Friend WithEvents txtPC As MaskedTextBox
+    Friend WithEvents pnlWaitWindow As System.Windows.Forms.Panel
+    Friend WithEvents pnlSettingsCover As System.Windows.Forms.Panel
+    Friend WithEvents tmrSaveConfigWarning As System.Windows.Forms.Timer
+    Friend WithEvents pnlSaveConfigWarning As System.Windows.Forms.Panel
+    Friend WithEvents lblWarning As System.Windows.Forms.Label
+    Friend WithEvents lblSettings As System.Windows.Forms.Label
+    Friend WithEvents tmrMenuTimeOut As System.Windows.Forms.Timer
+    Friend WithEvents tmrWaitDotState As System.Windows.Forms.Timer
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents HomeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuInitSettings As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AdvancedToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BanjoMonitorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RFIDPowerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AntennaPortsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TMReadAttemptsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BulkCodeGeneratorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ResetScanParamToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents pnlWelcome As System.Windows.Forms.Panel
+    Friend WithEvents txtModelNum As System.Windows.Forms.TextBox
+    Friend WithEvents picScanMode As System.Windows.Forms.PictureBox
+    Friend WithEvents pnlScanMode As System.Windows.Forms.Panel
+    Friend WithEvents LblDeviceMode As System.Windows.Forms.Label
+    Friend WithEvents LblCheckScanner As System.Windows.Forms.Label
+    Friend WithEvents pnlReconnect As System.Windows.Forms.Panel
+    Friend WithEvents btnOK As System.Windows.Forms.Button
+    Friend WithEvents pnlBluetooth As System.Windows.Forms.Panel
+    Friend WithEvents chkUSBKeyboard As System.Windows.Forms.CheckBox
+    Friend WithEvents picIconDevice As System.Windows.Forms.PictureBox
+    Friend WithEvents LblConnectionMode As System.Windows.Forms.Label
+    Friend WithEvents chkDebug As System.Windows.Forms.CheckBox
+    Friend WithEvents lblRecordsAvailible As System.Windows.Forms.Label
+    Friend WithEvents btnReconnect As System.Windows.Forms.Button
+    Friend WithEvents txtDeviceID As System.Windows.Forms.TextBox
+    Friend WithEvents LblDeviceID As System.Windows.Forms.Label
+    Friend WithEvents txtRefer As System.Windows.Forms.TextBox
+    Friend WithEvents txtRowType As System.Windows.Forms.TextBox
+    Friend WithEvents lblRowType As System.Windows.Forms.Label
+    Friend WithEvents txtRouteDestinations As System.Windows.Forms.TextBox
+    Friend WithEvents lblRouteDestinations As System.Windows.Forms.Label
+    Friend WithEvents txtRouteNum As System.Windows.Forms.TextBox
+    Friend WithEvents lblRouteNum As System.Windows.Forms.Label
+    Friend WithEvents txtLoadsNum As System.Windows.Forms.TextBox
+    Friend WithEvents lblLoadNums As System.Windows.Forms.Label
+    Friend WithEvents pnlCapturePower As System.Windows.Forms.Panel
+    Friend WithEvents txtCaptureRFIDPower As System.Windows.Forms.TextBox
+    Friend WithEvents lblCapturePower As System.Windows.Forms.Label
+    Friend WithEvents picIconRfidAntenna As System.Windows.Forms.PictureBox
+    Friend WithEvents LblRefid As System.Windows.Forms.Label
+    Friend WithEvents pnlScannerScan As System.Windows.Forms.Panel
+    Friend WithEvents optKeyboard As System.Windows.Forms.RadioButton
+    Friend WithEvents optHardwareScanner As System.Windows.Forms.RadioButton
+    Friend WithEvents pnlReadAttempts As System.Windows.Forms.Panel
+    Friend WithEvents nudReadAttempts As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblReadAttempts As System.Windows.Forms.Label
+    Friend WithEvents pnlMenu As System.Windows.Forms.Panel
+    Friend WithEvents btnConfigSelect As System.Windows.Forms.Button
+    Friend WithEvents cmbDefaultContent As System.Windows.Forms.ComboBox
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents chkDisableMenu As System.Windows.Forms.CheckBox
+    Friend WithEvents chkBox4Input As System.Windows.Forms.CheckBox
+    Friend WithEvents pnlCount As System.Windows.Forms.Panel
+    Friend WithEvents cmbCount As System.Windows.Forms.NumericUpDown
+    Friend WithEvents LblCount As System.Windows.Forms.Label
+    Friend WithEvents ChkHideCount As System.Windows.Forms.CheckBox
+    Friend WithEvents pnlAntennaPorts As System.Windows.Forms.Panel
+    Friend WithEvents rdoThreePorts As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoOnePort As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoTwoPorts As System.Windows.Forms.RadioButton
+    Friend WithEvents ChkScanAllRFIDTag As System.Windows.Forms.CheckBox
+    Friend WithEvents txtScanTime As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblScanTime As System.Windows.Forms.Label
+    Friend WithEvents panRfid As System.Windows.Forms.Panel
+    Friend WithEvents chkEnableRfid As System.Windows.Forms.CheckBox
+    Friend WithEvents pnlSaveSettings As System.Windows.Forms.Panel
+    Friend WithEvents btnSaveSettings As System.Windows.Forms.Button
+    Friend WithEvents pnlScanner As System.Windows.Forms.Panel
+    Friend WithEvents btnApply As System.Windows.Forms.Button
+    Friend WithEvents chkAutoRange As System.Windows.Forms.CheckBox
+    Friend WithEvents chkDiff As System.Windows.Forms.CheckBox
+    Friend WithEvents txtDiff As System.Windows.Forms.NumericUpDown
+    Friend WithEvents chkWordEndChar As System.Windows.Forms.CheckBox
+    Friend WithEvents chkEndChar As System.Windows.Forms.CheckBox
+    Friend WithEvents txtWordEndChar As System.Windows.Forms.TextBox
+    Friend WithEvents txtEndChar As System.Windows.Forms.TextBox
+    Friend WithEvents chkWordStartChar As System.Windows.Forms.CheckBox
+    Friend WithEvents chkStartChar As System.Windows.Forms.CheckBox
+    Friend WithEvents txtWordStartChar As System.Windows.Forms.TextBox
+    Friend WithEvents txtStartChar As System.Windows.Forms.TextBox
+    Friend WithEvents chkWordTotalLength As System.Windows.Forms.CheckBox
+    Friend WithEvents chkTotalLength As System.Windows.Forms.CheckBox
+    Friend WithEvents txtWordTotalLength As System.Windows.Forms.TextBox
+    Friend WithEvents txtTotalLength As System.Windows.Forms.TextBox
+    Friend WithEvents chkWordCustomLength As System.Windows.Forms.CheckBox
+    Friend WithEvents chkCustomLength As System.Windows.Forms.CheckBox
+    Friend WithEvents txtWordCustomLength As System.Windows.Forms.TextBox
+    Friend WithEvents txtCustomLengths As System.Windows.Forms.TextBox
+    Friend WithEvents lblBarcodeLengths As System.Windows.Forms.Label
+    Friend WithEvents pnlExtras As System.Windows.Forms.Panel
+    Friend WithEvents pnlYellow As System.Windows.Forms.Panel
+    Friend WithEvents pnlYellowInner As System.Windows.Forms.Panel
+    Friend WithEvents chkYellowName As System.Windows.Forms.CheckBox
+    Friend WithEvents rdoYellowSwitchDisable As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoYellowScan1Length As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoYellowScanAllLengths As System.Windows.Forms.RadioButton
+    Friend WithEvents pnlGreen As System.Windows.Forms.Panel
+    Friend WithEvents pnlGreenInner As System.Windows.Forms.Panel
+    Friend WithEvents chkGreenName As System.Windows.Forms.CheckBox
+    Friend WithEvents rdoGreenSwitchDisable As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoGreenScan1Length As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoGreenScanAllLengths As System.Windows.Forms.RadioButton
+    Friend WithEvents pnlScanStyleMain As System.Windows.Forms.Panel
+    Friend WithEvents pnlLabelStyleMainInner As System.Windows.Forms.Panel
+    Friend WithEvents rdoLabelStyleRL6 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoLabelStyleLXE As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoLabelStyleAval As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoLabelStyleBT2 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblScanStyleMain As System.Windows.Forms.Label
+    Friend WithEvents panBeepLevel As System.Windows.Forms.Panel
+    Friend WithEvents txtBeepLevel As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblBeepLevel As System.Windows.Forms.Label
+    Friend WithEvents PicIconScanner As System.Windows.Forms.PictureBox
+    Friend WithEvents LblScanner As System.Windows.Forms.Label
+    Friend WithEvents pnlTestContent As System.Windows.Forms.Panel
+    Friend WithEvents pnlTestHand As System.Windows.Forms.Panel
+    Friend WithEvents txtHandID As System.Windows.Forms.TextBox
+    Friend WithEvents cmbPackMethod As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbSortMethod As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbTrayOrPack As System.Windows.Forms.ComboBox
+    Friend WithEvents txtRowNum As System.Windows.Forms.TextBox
+    Friend WithEvents LblTestHand As System.Windows.Forms.Label
+    Friend WithEvents LblTestRowNum As System.Windows.Forms.Label
+    Friend WithEvents cmbScanner As System.Windows.Forms.ComboBox
+    Friend WithEvents txtRacks As System.Windows.Forms.TextBox
+    Friend WithEvents LblMailType As System.Windows.Forms.Label
+    Friend WithEvents LblTestScanner As System.Windows.Forms.Label
+    Friend WithEvents lblNumRacks As System.Windows.Forms.Label
+    Friend WithEvents txtLogon As System.Windows.Forms.TextBox
+    Friend WithEvents LblTestSortMethod As System.Windows.Forms.Label
+    Friend WithEvents LblTestLogon As System.Windows.Forms.Label
+    Friend WithEvents LblSortationMethod As System.Windows.Forms.Label
+    Friend WithEvents LblTestPack As System.Windows.Forms.Label
+    Friend WithEvents cmbMenuContext As System.Windows.Forms.ComboBox
+    Friend WithEvents lblMenuContext As System.Windows.Forms.Label
+    Friend WithEvents lblUser As System.Windows.Forms.Label
+    Friend WithEvents txtUser As System.Windows.Forms.TextBox
+    Friend WithEvents LblScannerMake As System.Windows.Forms.Label
+    Friend WithEvents cmbType As System.Windows.Forms.ComboBox
+    Friend WithEvents lblType As System.Windows.Forms.Label
+    Friend WithEvents pnlDevice As System.Windows.Forms.Panel
+    Friend WithEvents pnlSuperBag As System.Windows.Forms.Panel
+    Friend WithEvents chkSuperBagMode As System.Windows.Forms.CheckBox
+    Friend WithEvents lblSuperBagID As System.Windows.Forms.Label
+    Friend WithEvents txtSuperBagID As System.Windows.Forms.TextBox
+    Friend WithEvents PicScanductor As System.Windows.Forms.PictureBox
+    Friend WithEvents LblScanduct As System.Windows.Forms.Label
+    Friend WithEvents picSplashScreen As System.Windows.Forms.PictureBox
+    Friend WithEvents lblSaveConfigWarning As System.Windows.Forms.Label
+    Friend WithEvents cmdResetControl As System.Windows.Forms.Button
+    Friend WithEvents chkAutoRead As System.Windows.Forms.CheckBox
+    Friend WithEvents chkManualData As System.Windows.Forms.CheckBox
+
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
@@ -1850,7 +2037,228 @@ Partial Class frmInitialize
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 18.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+
+        '
+        ' Reader tool: the controls the form's code uses, placed in front of the settings panels.
+        '
+        Me.cboPort = New System.Windows.Forms.ComboBox()
+        Me.btnConnect = New System.Windows.Forms.Button()
+        Me.lblStatus = New System.Windows.Forms.Label()
+        Me.gbOperatingRegion = New System.Windows.Forms.GroupBox()
+        Me.rbFCC = New System.Windows.Forms.RadioButton()
+        Me.rbPRC = New System.Windows.Forms.RadioButton()
+        Me.rbVN = New System.Windows.Forms.RadioButton()
+        Me.rbTH = New System.Windows.Forms.RadioButton()
+        Me.rbEU3Region = New System.Windows.Forms.RadioButton()
+        Me.nudTXPower = New System.Windows.Forms.NumericUpDown()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.txtPC = New System.Windows.Forms.MaskedTextBox()
+        Me.txtTagID = New System.Windows.Forms.MaskedTextBox()
+        Me.btnWriteID = New System.Windows.Forms.Button()
+        Me.btnIncrement = New System.Windows.Forms.Button()
+        Me.cbAutoIncrement = New System.Windows.Forms.CheckBox()
+        Me.cb128bit = New System.Windows.Forms.CheckBox()
+        Me.chkManualData = New System.Windows.Forms.CheckBox()
+        Me.btnInventory = New System.Windows.Forms.Button()
+        Me.chkAutoRead = New System.Windows.Forms.CheckBox()
+        Me.cmdResetControl = New System.Windows.Forms.Button()
+        Me.lstTagList = New System.Windows.Forms.ListBox()
+        Me.StatusStrip1 = New System.Windows.Forms.StatusStrip()
+        Me.lblTags = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.gbOperatingRegion.SuspendLayout()
+        CType(Me.nudTXPower, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.StatusStrip1.SuspendLayout()
+        '
+        'cboPort
+        '
+        Me.cboPort.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboPort.Location = New System.Drawing.Point(12, 12)
+        Me.cboPort.Name = "cboPort"
+        Me.cboPort.Size = New System.Drawing.Size(220, 24)
+        '
+        'btnConnect
+        '
+        Me.btnConnect.Location = New System.Drawing.Point(240, 10)
+        Me.btnConnect.Name = "btnConnect"
+        Me.btnConnect.Size = New System.Drawing.Size(100, 28)
+        Me.btnConnect.Text = "Connect"
+        '
+        'lblStatus
+        '
+        Me.lblStatus.Location = New System.Drawing.Point(350, 14)
+        Me.lblStatus.Name = "lblStatus"
+        Me.lblStatus.Size = New System.Drawing.Size(300, 20)
+        Me.lblStatus.Text = "Not connected"
+        '
+        'gbOperatingRegion
+        '
+        Me.gbOperatingRegion.Controls.Add(Me.rbFCC)
+        Me.gbOperatingRegion.Controls.Add(Me.rbPRC)
+        Me.gbOperatingRegion.Controls.Add(Me.rbVN)
+        Me.gbOperatingRegion.Controls.Add(Me.rbTH)
+        Me.gbOperatingRegion.Controls.Add(Me.rbEU3Region)
+        Me.gbOperatingRegion.Location = New System.Drawing.Point(12, 44)
+        Me.gbOperatingRegion.Name = "gbOperatingRegion"
+        Me.gbOperatingRegion.Size = New System.Drawing.Size(330, 52)
+        Me.gbOperatingRegion.Text = "Region"
+        '
+        'rbFCC
+        '
+        Me.rbFCC.Location = New System.Drawing.Point(8, 20)
+        Me.rbFCC.Name = "rbFCC"
+        Me.rbFCC.Size = New System.Drawing.Size(60, 24)
+        Me.rbFCC.Text = "FCC"
+        '
+        'rbPRC
+        '
+        Me.rbPRC.Location = New System.Drawing.Point(70, 20)
+        Me.rbPRC.Name = "rbPRC"
+        Me.rbPRC.Size = New System.Drawing.Size(60, 24)
+        Me.rbPRC.Text = "PRC"
+        '
+        'rbVN
+        '
+        Me.rbVN.Location = New System.Drawing.Point(132, 20)
+        Me.rbVN.Name = "rbVN"
+        Me.rbVN.Size = New System.Drawing.Size(60, 24)
+        Me.rbVN.Text = "VN"
+        '
+        'rbTH
+        '
+        Me.rbTH.Location = New System.Drawing.Point(194, 20)
+        Me.rbTH.Name = "rbTH"
+        Me.rbTH.Size = New System.Drawing.Size(60, 24)
+        Me.rbTH.Text = "TH"
+        '
+        'rbEU3Region
+        '
+        Me.rbEU3Region.Location = New System.Drawing.Point(256, 20)
+        Me.rbEU3Region.Name = "rbEU3Region"
+        Me.rbEU3Region.Size = New System.Drawing.Size(60, 24)
+        Me.rbEU3Region.Text = "EU3"
+        '
+        'nudTXPower
+        '
+        Me.nudTXPower.DecimalPlaces = 1
+        Me.nudTXPower.Location = New System.Drawing.Point(350, 64)
+        Me.nudTXPower.Maximum = New Decimal(New Integer() {30, 0, 0, 0})
+        Me.nudTXPower.Minimum = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.nudTXPower.Name = "nudTXPower"
+        Me.nudTXPower.Size = New System.Drawing.Size(80, 22)
+        Me.nudTXPower.Value = New Decimal(New Integer() {22, 0, 0, 0})
+        '
+        'Label1
+        '
+        Me.Label1.Location = New System.Drawing.Point(12, 106)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(330, 20)
+        '
+        'txtPC
+        '
+        Me.txtPC.Location = New System.Drawing.Point(12, 134)
+        Me.txtPC.Name = "txtPC"
+        Me.txtPC.Size = New System.Drawing.Size(60, 22)
+        Me.txtPC.Text = "3000"
+        '
+        'txtTagID
+        '
+        Me.txtTagID.Location = New System.Drawing.Point(80, 134)
+        Me.txtTagID.Name = "txtTagID"
+        Me.txtTagID.Size = New System.Drawing.Size(260, 22)
+        '
+        'btnWriteID
+        '
+        Me.btnWriteID.Location = New System.Drawing.Point(350, 132)
+        Me.btnWriteID.Name = "btnWriteID"
+        Me.btnWriteID.Size = New System.Drawing.Size(100, 28)
+        Me.btnWriteID.Text = "Write"
+        '
+        'btnIncrement
+        '
+        Me.btnIncrement.Location = New System.Drawing.Point(460, 132)
+        Me.btnIncrement.Name = "btnIncrement"
+        Me.btnIncrement.Size = New System.Drawing.Size(110, 28)
+        Me.btnIncrement.Text = "Step Down"
+        '
+        'cbAutoIncrement
+        '
+        Me.cbAutoIncrement.Location = New System.Drawing.Point(12, 166)
+        Me.cbAutoIncrement.Name = "cbAutoIncrement"
+        Me.cbAutoIncrement.Size = New System.Drawing.Size(110, 24)
+        Me.cbAutoIncrement.Text = "Auto save"
+        '
+        'cb128bit
+        '
+        Me.cb128bit.Location = New System.Drawing.Point(126, 166)
+        Me.cb128bit.Name = "cb128bit"
+        Me.cb128bit.Size = New System.Drawing.Size(120, 24)
+        Me.cb128bit.Text = "16 hex digits"
+        '
+        'chkManualData
+        '
+        Me.chkManualData.Location = New System.Drawing.Point(250, 166)
+        Me.chkManualData.Name = "chkManualData"
+        Me.chkManualData.Size = New System.Drawing.Size(120, 24)
+        Me.chkManualData.Text = "Manual data"
+        '
+        'btnInventory
+        '
+        Me.btnInventory.Location = New System.Drawing.Point(12, 198)
+        Me.btnInventory.Name = "btnInventory"
+        Me.btnInventory.Size = New System.Drawing.Size(120, 28)
+        Me.btnInventory.Text = "Read Tags"
+        '
+        'chkAutoRead
+        '
+        Me.chkAutoRead.Location = New System.Drawing.Point(140, 200)
+        Me.chkAutoRead.Name = "chkAutoRead"
+        Me.chkAutoRead.Size = New System.Drawing.Size(100, 24)
+        Me.chkAutoRead.Text = "Auto read"
+        '
+        'cmdResetControl
+        '
+        Me.cmdResetControl.Location = New System.Drawing.Point(250, 198)
+        Me.cmdResetControl.Name = "cmdResetControl"
+        Me.cmdResetControl.Size = New System.Drawing.Size(100, 28)
+        Me.cmdResetControl.Text = "Stop"
+        '
+        'lstTagList
+        '
+        Me.lstTagList.Location = New System.Drawing.Point(12, 234)
+        Me.lstTagList.Name = "lstTagList"
+        Me.lstTagList.Size = New System.Drawing.Size(560, 300)
+        '
+        'StatusStrip1
+        '
+        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.lblTags})
+        Me.StatusStrip1.Name = "StatusStrip1"
+        '
+        'lblTags
+        '
+        Me.lblTags.Name = "lblTags"
+        Me.gbOperatingRegion.ResumeLayout(False)
+        CType(Me.nudTXPower, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.StatusStrip1.ResumeLayout(False)
+        Me.StatusStrip1.PerformLayout()
         Me.ClientSize = New System.Drawing.Size(1920, 1080)
+        Me.Controls.Add(Me.cboPort)
+        Me.Controls.Add(Me.btnConnect)
+        Me.Controls.Add(Me.lblStatus)
+        Me.Controls.Add(Me.gbOperatingRegion)
+        Me.Controls.Add(Me.nudTXPower)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.txtPC)
+        Me.Controls.Add(Me.txtTagID)
+        Me.Controls.Add(Me.btnWriteID)
+        Me.Controls.Add(Me.btnIncrement)
+        Me.Controls.Add(Me.cbAutoIncrement)
+        Me.Controls.Add(Me.cb128bit)
+        Me.Controls.Add(Me.chkManualData)
+        Me.Controls.Add(Me.btnInventory)
+        Me.Controls.Add(Me.chkAutoRead)
+        Me.Controls.Add(Me.cmdResetControl)
+        Me.Controls.Add(Me.lstTagList)
+        Me.Controls.Add(Me.StatusStrip1)
         Me.Controls.Add(Me.pnlWelcome)
         Me.Controls.Add(Me.picSplashScreen)
         Me.Controls.Add(Me.pnlWaitWindow)

@@ -25,7 +25,7 @@ Public Class frmMassTagClear
         Dim stat As FTDI.StatusCode
         Dim i As UInt32
         Dim listOfDevices As List(Of FTDI.DeviceInfo)
-        If FT_S.FT_CreateDeviceInfoList(i, stat) Then
+        If FTDIUSBPort.GetNumberAttachedDevices(i, stat) Then
             Log("FT_CreateDeviceInfoList: " & i.ToString())
             Log("")
         Else
@@ -39,7 +39,7 @@ Public Class frmMassTagClear
         End If
         listOfDevices = Nothing
 
-        If (FT_S.FT_GetDeviceInfoList(listOfDevices, stat)) Then
+        If (FTDIUSBPort.GetDeviceList(listOfDevices, stat)) Then
             If listOfDevices.Count > 0 Then
                 For Each di As FTDI.DeviceInfo In listOfDevices
                     If (di.ID = GEMINI_UHF_PID OrElse di.ID = M6e_DevKit_PID) Then
@@ -59,6 +59,10 @@ Public Class frmMassTagClear
         Return sComPort
     End Function
 
+    Private Sub Log(Text As String)
+        frmMain.Log(RenleTro.Logger.LogLevel.Debug, Text)
+    End Sub
+
     Protected Overrides Sub OnLoad(e As System.EventArgs)
         MyBase.OnLoad(e)
         ListComPorts()
@@ -68,17 +72,17 @@ Public Class frmMassTagClear
         ' StartupPower is stored in hundredths, so 3000 loads as 30. NumericUpDown throws if the
         ' value falls outside its range, which is 5 to 30 until the reader reports its own limits.
         ' Setting Value also fires ValueChanged, which sends the power to the reader.
-        nudTXPower.Value = CDec(My.Settings.StartupPower / 100)
+        nudTXPower.Value = CDec(My.Settings.TXPower / 100)
     End Sub
 
     Protected Overrides Sub OnClosing(e As System.ComponentModel.CancelEventArgs)
         MyBase.OnClosing(e)
         ' The power is saved as the control value times 100, the inverse of OnLoad, before the
         ' reader is disconnected.
-        My.Settings.StartupPower = CInt(nudTXPower.Value * 100)
+        My.Settings.TXPower = CInt(nudTXPower.Value * 100)
         My.Settings.ComPort = cboPort.Text
         If Not mRdrMgr Is Nothing Then
-            mRdrMgr.Disconnect()
+            mRdrMgr.Stop(2000)
         End If
     End Sub
 
@@ -91,7 +95,7 @@ Public Class frmMassTagClear
         Next
         Dim listOfDevices As List(Of FTDI.DeviceInfo) = Nothing
         Dim stat As FTDI.StatusCode
-        If FT_S.FT_GetDeviceInfoList(listOfDevices, stat) Then
+        If FTDIUSBPort.GetDeviceList(listOfDevices, stat) Then
             For Each di As FTDI.DeviceInfo In listOfDevices
                 If (di.ID = GEMINI_UHF_PID OrElse di.ID = M6e_DevKit_PID) Then
                     ' Items.Add returns the new index, so a matching FTDI device is preselected.
@@ -106,7 +110,7 @@ Public Class frmMassTagClear
         If mRdrMgr.isConnected Then
             ' If Disconnect returns False, the connected controls stay as they are and only the
             ' status label reports it.
-            If mRdrMgr.Disconnect(1000) Then
+            If mRdrMgr.Stop(1000) Then
                 mbConnected = False
                 btnConnect.Text = "Connect"
                 UpdateConnectionControls(False)
@@ -123,15 +127,15 @@ Public Class frmMassTagClear
 
         ' Entries starting with "COM" came from GetPortNames. Any other entry is an FTDI serial
         ' number added by ListComPorts.
-        If cboPort.Text.StartsWith("COM") Then
-            mRdrMgr.SetComPort(cboPort.Text)
+        If cboPort.Text.StartsWith("COM") OrElse cboPort.Text.StartsWith("/dev/tty") Then
+            mRdrMgr.ComPort = cboPort.Text
         Else
-            mRdrMgr.SetFTDISerialNumber(cboPort.Text)
+            mRdrMgr.SerialNumber = cboPort.Text
         End If
-        mRdrMgr.SetAntennas(Antennas.NONE)
+        mRdrMgr.Antenna = Antennas.NONE
         ' The UI is not updated here. Buttons and labels change only when
         ' ConnectionStatusChanged(True) arrives.
-        mRdrMgr.Connect()
+        mRdrMgr.Start()
     End Sub
 
     Private Sub UpdateConnectionControls(bConnected As Boolean)
@@ -230,7 +234,7 @@ Public Class frmMassTagClear
 
         ' The count goes up once per success event, not once per row, so it is only reset when a
         ' new run starts.
-        If c.Status = M5eControl.M6eReaderStates.ERROR_SUCCESS Then
+        If c.Status = TagRecord.TagStatus.Verified Then
             miTagCount += 1
         End If
         lblCount.Text = miTagCount.ToString()
@@ -250,12 +254,12 @@ Public Class frmMassTagClear
             If Me.InvokeRequired Then
                 Dim ar As IAsyncResult = Me.BeginInvoke(New M5eControl.ReaderInformationChangeDelegate(AddressOf OnReaderInformationChange), sender, ri, s)
             Else
-                lblFWVersion.Text = ri.FirmwareVersion
+                lblFWVersion.Text = ri.FirmwareVersion.ToString()
                 lblReaderSN.Text = s
                 ' The reader's limits replace the designer range of 5 to 30. NumericUpDown pulls
                 ' Value into the new range, which can fire ValueChanged and resend the power.
-                nudTXPower.Minimum = CDec(sender.GetTransmitPowerMin)
-                nudTXPower.Maximum = CDec(sender.GetTransmitPowerMax)
+                nudTXPower.Minimum = CDec(sender.MinTxPower_dBm)
+                nudTXPower.Maximum = CDec(sender.MaxTxPower_dBm)
             End If
         Catch ex As Exception
             frmMain.Log(RenleTro.Logger.LogLevel.Error, "frmMassTagClear.OnReaderInformationChange: Exception: {0}", ex.Message)
@@ -263,7 +267,7 @@ Public Class frmMassTagClear
         End Try
     End Sub
 
-    Private Sub OnCtrlStatusChanged(sender As M5eControl, st As M5eControl.CtrlState) Handles mRdrMgr.CtrlStatusChanged
+    Private Sub OnCtrlStatusChanged(sender As M5eControl, st As M5eControl.CtrlState) Handles mRdrMgr.StatusChange
         Try
             If Me.InvokeRequired Then
                 Me.BeginInvoke(New M5eControl.StatusChangeDelegate(AddressOf OnCtrlStatusChanged), sender, st)
@@ -305,11 +309,11 @@ Public Class frmMassTagClear
             lsvTagList.Items.Clear()
             lblCount.Text = "0"
             miTagCount = 0
-            mRdrMgr.MassTagClear(cbUniqueEPC.Checked)
+            mRdrMgr.StartMassTagClear(cbUniqueEPC.Checked)
             btnMassClear.Text = "Starting..."
             Return
         End If
-        mRdrMgr.Stop(1000)
+        mRdrMgr.StopMassTagClearWithWait(1000)
         btnMassClear.Text = "Stopping..."
     End Sub
 
@@ -318,7 +322,7 @@ Public Class frmMassTagClear
     End Sub
 
     Private Sub nudTXPower_ValueChanged(sender As Object, e As EventArgs) Handles nudTXPower.ValueChanged
-        mRdrMgr.SetTransmitPower(nudTXPower.Value)
+        mRdrMgr.TxPower = nudTXPower.Value
     End Sub
 
     Private Sub cbUniqueEPC_CheckedChanged(sender As Object, e As EventArgs)

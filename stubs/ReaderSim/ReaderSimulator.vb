@@ -120,8 +120,8 @@ Public Class ReaderSimulator
     Public Property FirmwareVersion As UInteger = &H1070503UI
     Public Property Program As Byte = APP
     Public Property BaudRate As Integer = 115200
-    Public Property Region As Byte = 1
-    Public ReadOnly Regions As Byte() = {1, 2, 8}
+    Public Property Region As Byte = 8
+    Public ReadOnly Regions As Byte() = {1, 6, 8, &H10, &H11, &H12}
     Public Property TagProtocol As UShort = 5
     Public Property ReadPower As Short = 3000
     Public Property WritePower As Short = 3000

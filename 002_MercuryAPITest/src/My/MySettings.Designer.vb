@@ -114,5 +114,29 @@ Namespace My
                 Me("LastPC") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property OperatingRegion() As String
+            Get
+                Return CType(Me("OperatingRegion"),String)
+            End Get
+            Set
+                Me("OperatingRegion") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
+        Public Property AutoReadByDefault() As Boolean
+            Get
+                Return CType(Me("AutoReadByDefault"),Boolean)
+            End Get
+            Set
+                Me("AutoReadByDefault") = value
+            End Set
+        End Property
     End Class
 End Namespace

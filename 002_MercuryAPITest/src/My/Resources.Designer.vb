@@ -50,5 +50,11 @@ Namespace My.Resources
                 Return CType(ResourceManager.GetObject("SB07M", resourceCulture), Byte())
             End Get
         End Property
+
+        Friend ReadOnly Property no_button_pressed() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("no_button_pressed", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
     End Module
 End Namespace
