@@ -361,6 +361,11 @@ Public Class MercuryComm
             mConnectionStatus = False
         End If
 
+        If mReaderInformation IsNot Nothing Then
+            mReaderInformation.CurrentReaderState = mCurrentRunningProgram
+            mReaderInformation.ReaderConnected = mConnectionStatus
+        End If
+
         ' TxCmd and RxRsp overwrite mConnectionStatus on every exchange, so this returns
         ' whatever the last query (the serial number) left behind, not only the program query
         ' result.

@@ -234,6 +234,9 @@ Public Class ReaderInformation
     Public Property SupportedProtocols As UInt32
     ''' <summary>The serial number the module reported after its version.</summary>
     Public Property ReaderSerialNumber As String
+    ''' <summary>The program the module ran when the connection was set up, and whether that setup succeeded.</summary>
+    Public Property CurrentReaderState As ProgramCodes
+    Public Property ReaderConnected As Boolean
 
     ''' <summary>The firmware version as dotted hex, e.g. 01.07.05.03.</summary>
     Public Function AsAppVersion() As String

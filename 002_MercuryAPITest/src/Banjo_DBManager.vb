@@ -18,13 +18,13 @@ Public Class Banjo_DBManager
     ''' The service is registered once, when the class is first used, and every instance shares this
     ''' status.
     ''' </summary>
-    Friend Shared _serviceStatus As ServiceStatus = ServiceManager.AddService(GalaxyTrackDB_ServiceName)
+    Friend Shared _serviceStatus As ServiceStatus = New ServiceStatus(GalaxyTrackDB_ServiceName)
 
 #End Region
 
     Public Shared Function GetLastInitializedTag(MfrCode As Integer, StationId As Integer, ByRef ActTag As ACTUATOR128) As DBResponse
         Dim S As New Stopwatch
-        Dim resp As New DBResponse(ErrorCode.SUCCESS)
+        Dim resp As New DBResponse(ErrorCode.SUCCESS, "")
 
         ' The output is cleared first, so callers get Nothing on every failure path.
         ActTag = Nothing
@@ -41,9 +41,9 @@ Public Class Banjo_DBManager
                             If rdr.Read = True Then
                                 ' Only the first row is read, and any further rows are ignored.
                                 ActTag = JSONParser.ParseACT_JSON(SafeString(rdr("tag"), Nothing, False))
-                                resp.Success()
+                                resp.ClearError()
                             Else
-                                resp.Failure(ErrorCode.NO_DATA, "No Records Returned")
+                                resp.SetError(ErrorCode.NO_DATA, "No Records Returned")
                             End If
                         End Using
                     End Using
@@ -52,18 +52,18 @@ Public Class Banjo_DBManager
                 Catch ex As Exception
                     ' Debug.Assert(False) breaks into the debugger in Debug builds. In Release it
                     ' is compiled out, and the failure is reported only through resp.
-                    resp.Failure(ErrorCode.EXCEPTION_THROWN, ex.Message)
+                    resp.SetError(ErrorCode.EXCEPTION_THROWN, ex.Message)
                     Debug.Assert(False)
                 End Try
             Else
-                resp.Failure(ErrorCode.NOT_CONNECTED)
+                resp.SetError(ErrorCode.NOT_CONNECTED)
             End If
         End Using
         Return resp
     End Function
     Public Shared Function GetLastInitializedTagOnDate(MfrCode As Integer, StationId As Integer, MfrDate As DateTime, ByRef ActTag As ACTUATOR128) As DBResponse
         Dim S As New Stopwatch
-        Dim resp As New DBResponse(ErrorCode.UNDEFINED)
+        Dim resp As New DBResponse(ErrorCode.UNDEFINED, "")
 
         ActTag = Nothing
         Using conn As New SqlConnection(GetConnectionString())
@@ -81,20 +81,20 @@ Public Class Banjo_DBManager
                         Using rdr As SqlDataReader = cmd.ExecuteReader()
                             If rdr.Read = True Then
                                 ActTag = JSONParser.ParseACT_JSON(SafeString(rdr("tag"), Nothing, False))
-                                resp.Success()
+                                resp.ClearError()
                             Else
-                                resp.Failure(ErrorCode.NO_DATA, "No Records Returned")
+                                resp.SetError(ErrorCode.NO_DATA, "No Records Returned")
                             End If
                         End Using
                     End Using
 
 
                 Catch ex As Exception
-                    resp.Failure(ErrorCode.EXCEPTION_THROWN, ex.Message)
+                    resp.SetError(ErrorCode.EXCEPTION_THROWN, ex.Message)
                     Debug.Assert(False)
                 End Try
             Else
-                resp.Failure(ErrorCode.NOT_CONNECTED)
+                resp.SetError(ErrorCode.NOT_CONNECTED)
             End If
         End Using
         Return resp
@@ -105,7 +105,7 @@ Public Class Banjo_DBManager
     ''' <param name="ActTag">Actuator Object to get observation for.</param>
     Public Shared Function GetTagInitRecord(ActTag As ACTUATOR128, ByRef TagObs As TagObservation) As DBResponse
         Dim S As New Stopwatch
-        Dim resp As New DBResponse(ErrorCode.UNDEFINED)
+        Dim resp As New DBResponse(ErrorCode.UNDEFINED, "")
         ' The output is cleared first, so it is Nothing unless a row was read.
         TagObs = Nothing
         Using conn As New SqlConnection(GetConnectionString())
@@ -133,20 +133,20 @@ Public Class Banjo_DBManager
                                     .StationDesc = SafeString(rdr("station_desc"), "", False)
                                     .ErrorCode = SafeInt(rdr("error_code"), 0)
                                 End With
-                                resp.Success()
+                                resp.ClearError()
                             Else
-                                resp.Failure(ErrorCode.NO_DATA, "No Records Returned")
+                                resp.SetError(ErrorCode.NO_DATA, "No Records Returned")
                             End If
                         End Using
                     End Using
 
 
                 Catch ex As Exception
-                    resp.Failure(ErrorCode.EXCEPTION_THROWN, ex.Message)
+                    resp.SetError(ErrorCode.EXCEPTION_THROWN, ex.Message)
                     Debug.Assert(False)
                 End Try
             Else
-                resp.Failure(ErrorCode.NOT_CONNECTED)
+                resp.SetError(ErrorCode.NOT_CONNECTED)
             End If
         End Using
         Return resp
@@ -155,18 +155,18 @@ Public Class Banjo_DBManager
 
     Public Shared Function LogTagObservation(TagObs As TagObservation) As DBResponse
         Dim Stopper As Stopwatch = Stopwatch.StartNew
-        Dim resp As DBResponse = New DBResponse(ErrorCode.UNDEFINED)
+        Dim resp As DBResponse = New DBResponse(ErrorCode.UNDEFINED, "")
         Using conn As New SqlConnection(GetConnectionString())
             If TryOpenConnection(conn) Then
                 If LogTagObservation_Internal(conn, TagObs) = True Then
-                    resp.Success()
+                    resp.ClearError()
                 Else
                     ' Failures, including exceptions caught in LogTagObservation_Internal, are
                     ' reported as NO_DATA. The exception text goes only to the log.
-                    resp.Failure(ErrorCode.NO_DATA)
+                    resp.SetError(ErrorCode.NO_DATA)
                 End If
             Else
-                resp.Failure(ErrorCode.NOT_CONNECTED)
+                resp.SetError(ErrorCode.NOT_CONNECTED)
             End If
         End Using
         Stopper.Stop()
@@ -211,11 +211,11 @@ Public Class Banjo_DBManager
                 cmd.Parameters.AddWithValue("in_ant", TagObs.Antenna)
                 cmd.Parameters.AddWithValue("station_name", TagObs.StationName)
                 cmd.Parameters.AddWithValue("error_code", TagObs.ErrorCode)
-                r = (cmd.ExecuteNonQuery = ErrorCode.SUCCESS)
+                r = (cmd.ExecuteNonQuery <> 0)
             End Using
         Catch ex As Exception
             r = False
-            LogImmediate(LogLevel.Error, "Error logging Tag Observation: {0}", TagObs.ToString, ex.Message)
+            LogImmediate(LogLevel.Error, "Error logging Tag Observation: {0}: {1}", TagObs.ToString, ex.Message)
             Debug.Assert(False)
         End Try
         Return r
@@ -233,14 +233,14 @@ Public Class Banjo_DBManager
         Return r
     End Function
     Private Shared Sub Set_ServiceState(ss As ServiceStatus, CN_Good As Boolean, MSG As String)
-        Dim s As ServiceStatus.ServiceState = ServiceStatus.ServiceState.STOPPED
+        Dim s As ServiceStatus.ServiceState = ServiceStatus.ServiceState.Closed
         ' The message is overwritten on every attempt, so a successful open clears it to the
         ' default empty string.
         ss.ErrMsg = MSG
         If CN_Good = True Then
-            s = ServiceStatus.ServiceState.RUNNING
+            s = ServiceStatus.ServiceState.Open
         Else
-            s = ServiceStatus.ServiceState.STOPPED
+            s = ServiceStatus.ServiceState.Closed
         End If
         ' The event is raised only when the state flips, so repeated failures or successes do not
         ' notify listeners again.
@@ -282,7 +282,7 @@ Public Class Banjo_DBManager
         Dim res As Boolean
         Select Case ServiceName
             Case GalaxyTrackDB_ServiceName
-                res = (Banjo_DBManager._serviceStatus.State = ServiceStatus.ServiceState.RUNNING)
+                res = (Banjo_DBManager._serviceStatus.State = ServiceStatus.ServiceState.Open)
             Case Else
                 res = False
         End Select

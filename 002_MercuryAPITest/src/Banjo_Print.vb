@@ -60,6 +60,31 @@ Public Class TagObservation
     ''' </summary>
     Public ErrorCode As Integer
 
+    Public StationDesc As String
+
+    ''' <summary>The tag as a Banjo encoding: TagId seen as one.</summary>
+    <Xml.Serialization.XmlIgnoreAttribute()> _
+    Public Property Tag As RenleTro.Banjo.BanjoTag
+        Get
+            Return TryCast(Me.TagId, RenleTro.Banjo.BanjoTag)
+        End Get
+        Set(ByVal value As RenleTro.Banjo.BanjoTag)
+            Me.TagId = value
+        End Set
+    End Property
+
+    ''' <summary>Records the actuator as the observed tag.</summary>
+    Public Sub writeActuator(ByVal Actuator As RenleTro.Banjo.ACTUATOR128)
+        Me.TagId = Actuator
+    End Sub
+
+    ''' <summary>The encoding's EPC as hex, the text TryParse reads back.</summary>
+    Public Overloads Shared Function ToString(ByVal Encoding As EPCEncoding) As String
+        If TypeOf Encoding Is RenleTro.Banjo.BanjoTag Then Return DirectCast(Encoding, RenleTro.Banjo.BanjoTag).ToHex()
+        If TypeOf Encoding Is EPCMemory Then Return Encoding.ToString()
+        Return Nothing
+    End Function
+
 
     ''' <summary>
     ''' Creates a new TagObservation.

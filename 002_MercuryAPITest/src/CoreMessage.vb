@@ -4,7 +4,7 @@ Public MustInherit Class CoreMessage
 
   Public Sub New()
     MyBase.New()
-    ErrCode = Errors.NO_ERROR
+    ErrCode = ErrorCode.Success
     ErrMsg = ""
   End Sub
 
@@ -19,25 +19,25 @@ Public MustInherit Class CoreMessage
     Me.ErrMsg = Msg.ErrMsg
   End Sub
 
-  Public Sub SetError(ErrCode As ErrorCode, ErrMsg As String)
+  Public Sub SetError(ErrCode As ErrorCode, Optional ErrMsg As String = "")
     Me.ErrCode = ErrCode
     Me.ErrMsg = ErrMsg
   End Sub
 
   Public Sub ClearError()
-    ErrCode = Errors.NO_ERROR
+    ErrCode = ErrorCode.Success
     ErrMsg = ""
   End Sub
 
   Public ReadOnly Property IsError As Boolean
     Get
-      Return ErrCode <> Errors.NO_ERROR
+      Return ErrCode <> ErrorCode.Success
     End Get
   End Property
 
   Public ReadOnly Property IsTxError As Boolean
     Get
-      Return ErrCode >= Errors.RFID_ERROR
+      Return ErrCode >= ErrorCode.RFID_ERROR
     End Get
   End Property
 

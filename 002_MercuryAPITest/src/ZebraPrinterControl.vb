@@ -135,6 +135,7 @@ Public Class ZebraPrinterControl
     Function SetCommPort(PortName As String, BaudRate As Integer, Parity As IO.Ports.Parity, DataBits As Integer, StopBits As IO.Ports.StopBits, Handshake As IO.Ports.Handshake) As Boolean
         mPortName = PortName
         mBaudRate = BaudRate
+        Return True
     End Function
 
     Function SetCommPort(PortName As String, BaudRate As Integer) As Boolean

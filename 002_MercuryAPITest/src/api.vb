@@ -21,4 +21,10 @@ Public Enum ErrorCode
     ''' Pinned at 255; the members above take 1 to 8 by position, so reordering renumbers them.
     ''' </summary>
     Unknown = 255
+    NO_DATA = 4
+    EXCEPTION_THROWN = 3
+    NOT_CONNECTED = 7
+    UNDEFINED = 255
+    ''' <summary>Codes from this value on come from the RFID link; none is assigned yet.</summary>
+    RFID_ERROR = 256
 End Enum

@@ -138,5 +138,17 @@ Namespace My
                 Me("AutoReadByDefault") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property PrinterAddress() As String
+            Get
+                Return CType(Me("PrinterAddress"),String)
+            End Get
+            Set
+                Me("PrinterAddress") = value
+            End Set
+        End Property
     End Class
 End Namespace
