@@ -59,3 +59,29 @@ Public Class ToolScreenTests
         End Using
     End Sub
 End Class
+
+Public Class MassClearTests
+    <Fact>
+    Public Sub MassClearWritesEachTagOnceAndCountsItVerified()
+        Using usb As New UsbReader(ProgramTests.Tag1, ProgramTests.Tag2), form As New frmMassTagClear()
+            form.Show()
+            form.cboPort.SelectedItem = UsbReader.Serial
+            form.btnConnect.PerformClick()
+            Assert.True(ToolScreenTests.WaitFor(Function() form.lblFWVersion.Text <> "" AndAlso form.btnMassClear.Enabled))
+            Threading.Thread.Sleep(300)
+            form.cbUniqueEPC.Checked = True
+            form.btnMassClear.PerformClick()
+            Assert.True(ToolScreenTests.WaitFor(Function() form.lblCount.Text = "2", 20000))
+            Threading.Thread.Sleep(3000)
+            Windows.Forms.Application.DoEvents()
+            Assert.Equal("2", form.lblCount.Text)
+            Assert.Equal(2, form.lsvTagList.Items.Count)
+            Assert.All(form.lsvTagList.Items.Cast(Of Windows.Forms.ListViewItem)(), Sub(row) Assert.Equal("Verified", row.SubItems(3).Text))
+            Dim epcs = form.lsvTagList.Items.Cast(Of Windows.Forms.ListViewItem)().Select(Function(row) row.SubItems(2).Text).ToList()
+            Assert.NotEqual(epcs(0), epcs(1))
+            form.btnMassClear.PerformClick()
+            Assert.True(ToolScreenTests.WaitFor(Function() form.btnMassClear.Text = "Start Mass Clear"))
+            form.Close()
+        End Using
+    End Sub
+End Class
