@@ -413,11 +413,11 @@ Partial Public Class frmInitialize
         SetConnectedState(connected)
     End Sub
 
+    ''' <summary>Shows whether the reader is connected (a stopped read leaves it connected).</summary>
     Private Sub SetConnectedState(connected As Boolean)
+        connected = connected OrElse mRdrMgr.IsConnected
         btnConnect.Text = If(connected, "Disconnect", "Connect")
         cboPort.Enabled = Not connected
-        btnInventory.Enabled = connected
-        btnWriteID.Enabled = connected
     End Sub
 
     Private Sub nudTXPower_ValueChanged(sender As Object, e As EventArgs) Handles nudTXPower.ValueChanged

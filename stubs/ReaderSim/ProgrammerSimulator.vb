@@ -2,42 +2,15 @@
 ' 127.0.0.1; the FTDI driver stand-in forwards the device's bytes to it. On each connection it sends its firmware text,
 ' then keeps every "CALVENEX,..." command it receives (one per write) and prints it.
 Imports System.Collections.Generic
-Imports System.Net
 Imports System.Net.Sockets
 Imports System.Threading
 
-Public Class ProgrammerSimulator
-    Private mListener As TcpListener
+Public Class ProgrammerSimulator : Inherits LoopbackServer
     Public Property FirmwareText As String = "CALVENEX PROGRAMMER FW 1.0"
     ''' <summary>The commands received, in order.</summary>
     Public ReadOnly Commands As New List(Of String)
 
-    Public Function Start(port As Integer) As Integer
-        mListener = New TcpListener(IPAddress.Loopback, port)
-        mListener.Start()
-        Dim t As New Thread(AddressOf AcceptLoop) With {.IsBackground = True}
-        t.Start()
-        Return CType(mListener.LocalEndpoint, IPEndPoint).Port
-    End Function
-
-    Public Sub [Stop]()
-        mListener.Stop()
-    End Sub
-
-    Private Sub AcceptLoop()
-        Do
-            Dim client As TcpClient
-            Try
-                client = mListener.AcceptTcpClient()
-            Catch
-                Return
-            End Try
-            Dim t As New Thread(Sub() Serve(client)) With {.IsBackground = True}
-            t.Start()
-        Loop
-    End Sub
-
-    Private Sub Serve(client As TcpClient)
+    Protected Overrides Sub Serve(client As TcpClient)
         Using client
             Dim stream = client.GetStream()
             Dim hello = Text.Encoding.ASCII.GetBytes(FirmwareText)

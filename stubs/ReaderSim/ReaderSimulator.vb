@@ -100,7 +100,40 @@ Public Class SimTag
     End Function
 End Class
 
-Public Class ReaderSimulator
+'' <summary>A TCP listener on 127.0.0.1 that serves each client on its own thread.</summary>
+Public MustInherit Class LoopbackServer
+    Private mListener As TcpListener
+
+    ''' <summary>Listens on 127.0.0.1 (0 = any free port); returns the port.</summary>
+    Public Function Start(port As Integer) As Integer
+        mListener = New TcpListener(IPAddress.Loopback, port)
+        mListener.Start()
+        Dim t As New Thread(AddressOf AcceptLoop) With {.IsBackground = True}
+        t.Start()
+        Return CType(mListener.LocalEndpoint, IPEndPoint).Port
+    End Function
+
+    Public Sub [Stop]()
+        mListener.Stop()
+    End Sub
+
+    Private Sub AcceptLoop()
+        Do
+            Dim client As TcpClient
+            Try
+                client = mListener.AcceptTcpClient()
+            Catch
+                Return
+            End Try
+            Dim t As New Thread(Sub() Serve(client)) With {.IsBackground = True}
+            t.Start()
+        Loop
+    End Sub
+
+    Protected MustOverride Sub Serve(client As TcpClient)
+End Class
+
+Public Class ReaderSimulator : Inherits LoopbackServer
     Public Const APP As Byte = &H12, BOOTLOADER As Byte = &H11
     Const ST_OK As UShort = 0, ST_WRONG_LENGTH As UShort = &H100, ST_BAD_OPCODE As UShort = &H101
     Const ST_BAD_VALUE As UShort = &H105, ST_BAD_CRC As UShort = &H10B, ST_NO_TAGS As UShort = &H400
@@ -112,7 +145,6 @@ Public Class ReaderSimulator
     Private mField As New List(Of SimTag)
     Private ReadOnly mBuffer As New List(Of BufferedTag)
     Private mBufferRead As Integer
-    Private mListener As TcpListener
     Private ReadOnly mLock As New Object
 
     Public Property SerialNumber As String = "SIM00001"
@@ -147,33 +179,7 @@ Public Class ReaderSimulator
         LoadField()
     End Sub
 
-    ''' <summary>Listens on 127.0.0.1 (0 = any free port) and serves one client at a time. Returns the port.</summary>
-    Public Function Start(port As Integer) As Integer
-        mListener = New TcpListener(IPAddress.Loopback, port)
-        mListener.Start()
-        Dim t As New Thread(AddressOf AcceptLoop) With {.IsBackground = True}
-        t.Start()
-        Return CType(mListener.LocalEndpoint, IPEndPoint).Port
-    End Function
-
-    Public Sub [Stop]()
-        mListener.Stop()
-    End Sub
-
-    Private Sub AcceptLoop()
-        Do
-            Dim client As TcpClient
-            Try
-                client = mListener.AcceptTcpClient()
-            Catch
-                Return
-            End Try
-            Dim t As New Thread(Sub() Serve(client)) With {.IsBackground = True}
-            t.Start()
-        Loop
-    End Sub
-
-    Private Sub Serve(client As TcpClient)
+    Protected Overrides Sub Serve(client As TcpClient)
         Using client
             Dim stream = client.GetStream()
             Dim pending As New List(Of Byte)
