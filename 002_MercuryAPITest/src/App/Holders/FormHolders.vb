@@ -41,29 +41,21 @@ Namespace Global.App.Holders
         End Function
     End Class
 
-    Friend NotInheritable Class SlotHolder060
+    Friend Class SlotHolder060
         Public Shared Function Invoke(Text As String) As Boolean
             Return String.IsNullOrEmpty(Text)
         End Function
     End Class
 
-    Friend NotInheritable Class InstanceHolder083
-        Public Shared Function Invoke(Text As String) As Boolean
-            Return String.IsNullOrEmpty(Text)
-        End Function
-    End Class
+    Friend NotInheritable Class InstanceHolder083 : Inherits SlotHolder060 : End Class
 
-    Friend NotInheritable Class SelfHolder1432
+    Friend Class SelfHolder1432
         Public Shared Function Apply(Target As Control) As String
             Return Target.Text
         End Function
     End Class
 
-    Friend NotInheritable Class SelfHolder140
-        Public Shared Function Apply(Target As Control) As String
-            Return Target.Text
-        End Function
-    End Class
+    Friend NotInheritable Class SelfHolder140 : Inherits SelfHolder1432 : End Class
 
     Friend NotInheritable Class SelfHolder1102
         Public Shared Sub Invoke()
@@ -77,17 +69,13 @@ Namespace Global.App.Holders
         End Sub
     End Class
 
-    Friend NotInheritable Class Holder020
+    Friend Class Holder020
         Public Shared Sub Invoke(Level As RenleTro.Logger.LogLevel, Text As String, Args As Object())
             RenleTro.Logger.Log(Level, Text, Args)
         End Sub
     End Class
 
-    Friend NotInheritable Class SingletonHolder0552
-        Public Shared Sub Invoke(Level As RenleTro.Logger.LogLevel, Text As String, Args As Object())
-            RenleTro.Logger.Log(Level, Text, Args)
-        End Sub
-    End Class
+    Friend NotInheritable Class SingletonHolder0552 : Inherits Holder020 : End Class
 
     Friend NotInheritable Class Holder126
         Public Shared Function Invoke(A As String, B As String, Comparison As StringComparison) As Integer
@@ -191,17 +179,13 @@ Namespace Global.App.Holders
         End Sub
     End Class
 
-    Friend NotInheritable Class ButtonTextSetter
+    Friend Class ButtonTextSetter
         Public Shared Sub Apply(Target As Control, Text As String)
             Target.Text = Text
         End Sub
     End Class
 
-    Friend NotInheritable Class Holder099
-        Public Shared Sub Apply(Target As Control, Text As String)
-            Target.Text = Text
-        End Sub
-    End Class
+    Friend NotInheritable Class Holder099 : Inherits ButtonTextSetter : End Class
 
     Friend NotInheritable Class SelfHolder009
         Public Shared Sub Apply(Target As ToolStripItem, Text As String)
@@ -209,11 +193,7 @@ Namespace Global.App.Holders
         End Sub
     End Class
 
-    Friend NotInheritable Class Holder057
-        Public Shared Sub Apply(Target As Control, Text As String)
-            Target.Text = Text
-        End Sub
-    End Class
+    Friend NotInheritable Class Holder057 : Inherits ButtonTextSetter : End Class
 
     Friend NotInheritable Class Holder016
         Public Shared Function Apply(Target As Control) As Boolean
