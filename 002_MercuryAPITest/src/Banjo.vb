@@ -20,6 +20,13 @@ Namespace Global.RenleTro.Banjo
         Public Function ToHex() As String
             Return ArrayEx.AsString(ToWords(), "", "")
         End Function
+
+        ''' <summary>Reads the fields of an encoding from its EPC words.</summary>
+        Protected Shared Function WordReader(Words As UShort()) As ByteReader
+            Dim w As New ByteWriter()
+            w.WriteUInt16Array(Words)
+            Return New ByteReader(w.ToArray())
+        End Function
     End Class
 
     ''' <summary>
@@ -104,9 +111,7 @@ Namespace Global.RenleTro.Banjo
         End Function
 
         Friend Shared Function FromWords(words As UShort()) As ACTUATOR128
-            Dim w As New ByteWriter()
-            w.WriteUInt16Array(words)
-            Dim r As New ByteReader(w.ToArray())
+            Dim r = WordReader(words)
             r.ReadUInt8()
             Return New ACTUATOR128 With {.Filter = CType(r.ReadUInt8(), FilterValues), .Model_Number = r.ReadUInt32().ToString(),
                 .Model_Specific_Number = r.ReadUInt16(), .MfrCode = r.ReadUInt8(), .StationId = r.ReadUInt8(),
@@ -151,9 +156,7 @@ Namespace Global.RenleTro.Banjo
         End Function
 
         Friend Shared Function FromWords(words As UShort()) As Epc96Data
-            Dim w As New ByteWriter()
-            w.WriteUInt16Array(words)
-            Dim r As New ByteReader(w.ToArray())
+            Dim r = WordReader(words)
             Dim e As New Epc96Data With {.Vapid = r.ReadUInt16(), .Sku = r.ReadUInt32(), .BatchLot = r.ReadUInt16()}
             Dim last = r.ReadUInt32()
             e.SerialNumber = last >> 8
