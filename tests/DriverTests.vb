@@ -57,6 +57,22 @@ Public Class DriverTests
     End Sub
 
     <Fact>
+    Public Sub UiiFilterWritesAndKillsOnlyTheTagItNames()
+        Const Tag3 = "300833B2DDD9014000000003 E2801105200074A0A1B20003"
+        Using f As New Field(Tag1, Tag2, Tag3), reader As New MercuryComm()
+            reader.ConnectEthernet("127.0.0.1", f.Port)
+            Dim filter As New SelectFilter(SelectContents.UII, False, False, 0, 0, RenleTro.Utility.AddressExtensions.HexToByteArray("300833B2DDD9014000000003"))
+            Assert.True(reader.C1G2WriteMemoryBank(0, MemoryBank.RESERVED, 0, filter, New UShort() {&HDEAD, &HC0DE}, 500))
+            Assert.True(reader.C1G2KillTag(&HDEADC0DEUI, filter))
+            Dim count As Byte
+            Dim tags As List(Of RFIDTag) = Nothing
+            Assert.True(reader.ReadTagMultiple(100, count))
+            Assert.True(reader.GetTagsInBuffer(MetaDataFlags.ReadCount, tags))
+            Assert.Equal({"300833B2DDD9014000000001", "300833B2DDD9014000000002"}, tags.Select(Function(t) t.EPCString))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TwoRepliesInOneChunkAreBothTaken()
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()

@@ -263,9 +263,10 @@ Public Class SelectFilter
 
     ''' <param name="BitLength">0 for the whole of Data.</param>
     Public Sub New(Contents As SelectContents, UsePointers As Boolean, Invert As Boolean, BitPointer As UInt32, BitLength As UInt16, Data As Byte())
-        Me.UsePointers = UsePointers
+        ' A UII select always carries its pattern: the whole EPC, matched without a bit pointer.
+        Me.UsePointers = UsePointers OrElse Contents = SelectContents.UII
         ' Bit 3 inverts the match; bit 4 says a pattern (DataToBytes) follows.
-        SelectOptions = CByte(Contents) Or If(Invert, CByte(&H8), CByte(0)) Or If(UsePointers, CByte(&H10), CByte(0))
+        SelectOptions = CByte(Contents) Or If(Invert, CByte(&H8), CByte(0)) Or If(Me.UsePointers, CByte(&H10), CByte(0))
         mBitPointer = BitPointer
         mData = If(Data, New Byte() {})
         mBitLength = If(BitLength = 0, CUShort(mData.Length * 8), BitLength)

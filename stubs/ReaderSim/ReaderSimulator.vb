@@ -306,6 +306,8 @@ Public Class ReaderSimulator : Inherits LoopbackServer
         patternLength = 5 + byteLen
         Dim pattern = data.Skip(p + 5).Take(byteLen).ToArray()
         Dim invert = (option_ And &H8) <> 0
+        ' A UII select (contents 1) names a whole EPC; its bit pointer is not used.
+        If (option_ And &H7) = 1 Then Return live.Where(Function(t) (MatchesBits(t, &H20, bitLen, pattern) AndAlso bitLen = t.Epc.Length * 16) <> invert).ToList()
         Return live.Where(Function(t) MatchesBits(t, bitPtr, bitLen, pattern) <> invert).ToList()
     End Function
 
