@@ -558,7 +558,8 @@ Public Class ReaderSimulator : Inherits LoopbackServer
 End Class
 
 Module Program
-    ''' <summary>ReaderSim.exe PORT TAGFILE [SERIAL], or ReaderSim.exe --programmer PORT [FIRMWARE-TEXT]</summary>
+    ''' <summary>ReaderSim.exe PORT TAGFILE [SERIAL [FIRMWARE [HARDWARE]]] (versions in hex, "-" keeps the default), or
+    ''' ReaderSim.exe --programmer PORT [FIRMWARE-TEXT]</summary>
     Sub Main(args As String())
         If args.Length >= 2 AndAlso args(0) = "--programmer" Then
             Dim programmer As New ProgrammerSimulator()
@@ -567,11 +568,13 @@ Module Program
             Thread.Sleep(Timeout.Infinite)
         End If
         If args.Length < 2 Then
-            Console.Error.WriteLine("usage: ReaderSim.exe PORT TAGFILE [SERIAL] | ReaderSim.exe --programmer PORT [FIRMWARE-TEXT]")
+            Console.Error.WriteLine("usage: ReaderSim.exe PORT TAGFILE [SERIAL [FIRMWARE [HARDWARE]]] | ReaderSim.exe --programmer PORT [FIRMWARE-TEXT]")
             Environment.Exit(2)
         End If
         Dim sim As New ReaderSimulator(args(1))
-        If args.Length > 2 Then sim.SerialNumber = args(2)
+        If args.Length > 2 AndAlso args(2) <> "-" Then sim.SerialNumber = args(2)
+        If args.Length > 3 AndAlso args(3) <> "-" Then sim.FirmwareVersion = Convert.ToUInt32(args(3), 16)
+        If args.Length > 4 AndAlso args(4) <> "-" Then sim.HardwareVersion = Convert.ToUInt32(args(4), 16)
         Dim port = sim.Start(Integer.Parse(args(0)))
         Console.WriteLine("Reader simulator listening on 127.0.0.1:{0}", port)
         Thread.Sleep(Timeout.Infinite)
