@@ -283,7 +283,9 @@ Public Class frmMassTagClear
                         lblReaderStatus.Text = "Faulted"
                     Case M5eControl.CtrlState.Stopped
                         lblReaderStatus.Text = "Stopped"
-                        UpdateConnectionControls(True)
+                        ' Stopped comes from a stopped read and from the worker's end after a
+                        ' Disconnect, so the controls follow the connection.
+                        UpdateConnectionControls(mbConnected)
                     Case M5eControl.CtrlState.ReadingTag
                         lblReaderStatus.Text = "ReadingTag"
                     Case M5eControl.CtrlState.WritingTag
