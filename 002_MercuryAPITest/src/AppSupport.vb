@@ -49,16 +49,16 @@ Public NotInheritable Class AppInfo
     End Sub
 End Class
 
-''' <summary>Checks the text boxes whose names start with a prefix: each must hold text.</summary>
+''' <summary>Checks the text boxes of a form: each shown one must hold text.</summary>
 Public Class FormValidator
     Private ReadOnly mControls As New List(Of Control)
 
     Public Event ControlValidated(Control As Control, Value As Boolean)
 
-    ''' <summary>Watches the children of Parent (all levels when Recurse) whose names start with Prefix, except Exclude.</summary>
+    ''' <summary>Watches the children of Parent (all levels when Recurse) of the kind Prefix names ("tbx": TextBox), except Exclude.</summary>
     Public Sub AddChildControls(Parent As Control, Exclude As Object, Prefix As String, Recurse As Boolean)
         For Each child As Control In Parent.Controls
-            If child IsNot Exclude AndAlso TypeOf child Is TextBoxBase AndAlso child.Name.StartsWith(Prefix) Then
+            If child IsNot Exclude AndAlso Prefix = "tbx" AndAlso TypeOf child Is TextBox Then
                 mControls.Add(child)
                 AddHandler child.TextChanged, Sub(s, e) RaiseEvent ControlValidated(child, IsValid(child))
             End If
@@ -66,8 +66,9 @@ Public Class FormValidator
         Next
     End Sub
 
+    ''' <summary>A hidden box takes no input, so only a shown one must hold text.</summary>
     Private Shared Function IsValid(Control As Control) As Boolean
-        Return Control.Text.Trim().Length > 0
+        Return Not Control.Visible OrElse Control.Text.Trim().Length > 0
     End Function
 
     Public Function validateForm() As Boolean

@@ -216,6 +216,7 @@ Partial Class frmBanjoWrite
         Me.btnPrintStart.Location = New System.Drawing.Point(12, 88)
         Me.btnPrintStart.Size = New System.Drawing.Size(120, 30)
         Me.btnPrintStart.Text = "Start"
+        Me.btnPrintStart.Visible = False
         Me.grpActuator128Print.Controls.Add(Me.btnPrintStart)
         '
         'btnPrintPause
