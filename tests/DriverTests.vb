@@ -40,6 +40,10 @@ Public Class DriverTests
             Assert.True(reader.ReadTagMultiple(100, count))
             Assert.Equal(0, count)
             Assert.Equal(MercuryComm.StatusCode.MSG_PROTOCOL_NO_TAGS_FOUND, CType(reader.LastStatusCode, MercuryComm.StatusCode))
+            ' A reader-side search longer than the default reply time is still waited for.
+            f.Write(Tag1)
+            Assert.True(reader.ReadTagMultipleWithData(AntennaSelection.Antenna_1, MemoryBank.TID, 0, 6, 3000, count))
+            Assert.Equal(1, count)
         End Using
     End Sub
 
@@ -80,7 +84,7 @@ Public Class DriverTests
             protocol.ConnectEthernet("127.0.0.1", CType(listener.LocalEndpoint, IPEndPoint).Port)
             Using server = listener.AcceptTcpClient()
                 Dim chunk As Byte() = {&HFF, 0, &H2A, 0, 0, &H1, &HE8, &HFF, 1, &H72, 0, 0, 31}
-                Dim crc = MercuryFrame.CalcCRC(chunk, 8, 4)
+                Dim crc = MercuryFrame.CalcCRC(chunk, 8, 5)
                 chunk = chunk.Concat({CByte(crc >> 8), CByte(crc And &HFF)}).ToArray()
                 server.GetStream().Write(chunk, 0, chunk.Length)
                 Dim first = MercuryRspFrame.TryCreate(protocol.RxResponse(2000))
@@ -88,6 +92,12 @@ Public Class DriverTests
                 Assert.Equal(&H2A, first.Command)
                 Assert.Equal(&H72, second.Command)
                 Assert.Equal(New Byte() {31}, second.Data)
+                ' A reply whose CRC does not match is dropped, and the next one still gets through.
+                chunk(12) = 30
+                server.GetStream().Write(chunk, 7, 8)
+                Assert.Null(protocol.RxResponse(500))
+                server.GetStream().Write(chunk, 0, 7)
+                Assert.Equal(&H2A, MercuryRspFrame.TryCreate(protocol.RxResponse(2000)).Command)
             End Using
         End Using
         listener.Stop()

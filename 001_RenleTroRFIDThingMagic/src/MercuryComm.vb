@@ -1012,7 +1012,7 @@ Public Class MercuryComm
         Cmd.SetData(CmdPayload.AsByteArray)
 
         'send command
-        If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) AndAlso Rsp IsNot Nothing Then
+        If TxCmdRxRsp(Cmd, Rsp, Timeout_ms + DEFAULT_RESPONSE_TIMEOUT_ms) AndAlso Rsp IsNot Nothing Then
             If Rsp.Data.Length >= 1 Then
                 'check for number of tags read
                 'NumTagsRead >= 1 in this case, or Status will be set to 0x300
@@ -1070,7 +1070,7 @@ Public Class MercuryComm
         Cmd.SetData(CmdPayload.AsByteArray)
 
         'send command
-        If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) AndAlso Rsp IsNot Nothing Then
+        If TxCmdRxRsp(Cmd, Rsp, Timeout_ms + DEFAULT_RESPONSE_TIMEOUT_ms) AndAlso Rsp IsNot Nothing Then
 
             ' A reply with no data always gives False, whatever its status.
             If Rsp.Data.Length >= 1 Then
@@ -1115,7 +1115,7 @@ Public Class MercuryComm
         Cmd.SetData(CmdPayload.AsByteArray())
 
         'send command
-        If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
+        If TxCmdRxRsp(Cmd, Rsp, Timeout_ms + DEFAULT_RESPONSE_TIMEOUT_ms) Then
             If Rsp IsNot Nothing Then
                 ' Data is replaced only when the reply is exactly 12 + 2 × WordCount bytes.
                 ' For example, 4 words needs 20 bytes. The result still comes from the status.
@@ -1282,7 +1282,7 @@ Public Class MercuryComm
         CmdPayload.WriteUInt16Array(Data)   'Set Bank Data
         Cmd.SetData(CmdPayload.AsByteArray)
 
-        If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
+        If TxCmdRxRsp(Cmd, Rsp, Timeout_ms + DEFAULT_RESPONSE_TIMEOUT_ms) Then
 
             ' Success is the dedicated write status, not SUCCESS.
             RtnVal = (Rsp.Status = StatusCode.MSG_PROTOCOL_WRITE_SUCCEED)
@@ -1421,7 +1421,7 @@ Public Class MercuryComm
         Cmd.SetData(CmdPayload.AsByteArray)
 
         'Send the Tag-Lock Command
-        If TxCmdRxRsp(Cmd, Rsp, DEFAULT_RESPONSE_TIMEOUT_ms) Then
+        If TxCmdRxRsp(Cmd, Rsp, Timeout_ms + DEFAULT_RESPONSE_TIMEOUT_ms) Then
             ' Success is the dedicated lock status.
             RtnVal = (Rsp.Status = StatusCode.MSG_PROTOCOL_LOCK_SUCCEED)
         End If

@@ -246,7 +246,10 @@ Public Class MercuryFrame
         If DataLength > (Reader.Length - Reader.Offset - Mercury.muByteLenCRC) Then Return Nothing
         Result.mData = Reader.ReadBytes(DataLength)
 
-        Reader.ReadUInt16()
+        ' The CRC covers every byte after the address. A frame whose CRC does not match is
+        ' removed below like any other, but Nothing is returned for it.
+        Dim CRC As UInt16 = CalcCRC(Data, 1, CInt(Reader.Offset) - 1)
+        If Reader.ReadUInt16() <> CRC Then Result = Nothing
 
         '-- Remove the frame from the Data Array..
         Dim FrameLength As Integer = CInt(Reader.Length - Reader.Offset)

@@ -468,7 +468,7 @@ Public Class ReaderSimulator : Inherits LoopbackServer
                     Dim tags As List(Of SimTag)
                     Dim count As Integer
                     ' The module searches for the whole timeout before it answers.
-                    Thread.Sleep(Math.Min(2000, CInt(GetU16(d, If(len = 4, 2, 3)))))
+                    Thread.Sleep(CInt(GetU16(d, If(len = 4, 2, 3))))
                     If len = 4 Then
                         tags = mField.Where(Function(t) Not t.Killed).ToList()
                         count = Inventory(tags, -1, 0, 0)
