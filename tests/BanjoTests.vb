@@ -12,6 +12,7 @@ Public Class BanjoTests
         Assert.Equal(tag.ToHex(), back.ToHex())
         Assert.Equal(tag.SerNum, back.SerNum)
         Assert.Equal(json, ACTUATOR128.Serialize(back))
+        Assert.Same(tag, New TagObservation(Date.Now, tag, "", "", TagObservation.ObservationType.Kill, 0).Clone().ActuatorTag)
         Assert.Equal("null", ACTUATOR128.Serialize(Nothing))
         Assert.Throws(Of ArgumentNullException)(Function() JSONParser.ParseACT_JSON(Nothing))
     End Sub

@@ -41,6 +41,7 @@ Public Class ProgramTests
             Dim found As String = Nothing
             Assert.True(M5eControl.DetectUSBReader(found))
             manager.SerialNumber = found
+            manager.Gen2StartingQ = 5
             manager.Start()
             Assert.True(gotInfo.WaitOne(10000))
             Assert.Equal(New Version(1, 7, 5, 3), info.FirmwareVersion)
@@ -48,6 +49,22 @@ Public Class ProgramTests
             manager.StartReadTag(Timeout.Infinite)
             Assert.True(gotTags.WaitOne(10000))
             Assert.Equal({"300833B2DDD9014000000001", "300833B2DDD9014000000002"}, seen.OrderBy(Function(x) x))
+            Assert.True(manager.StopReadTagWithWait(5000))
+            Using probe As New MercuryComm()
+                probe.ConnectEthernet("127.0.0.1", usb.Field.Port)
+                Dim startingQ As Byte
+                Assert.True(probe.GetProtocolConfiguration(ProtocolValue.InitialQ, 3, startingQ))
+                Assert.Equal(5, startingQ)
+            End Using
+            ' A kill sets the kill password that it then uses.
+            usb.Field.Write(Tag1)
+            Dim killed As Boolean = False, gotKill As New ManualResetEvent(False)
+            AddHandler manager.KillTagResponse, Sub(s, t, ok, msg)
+                                                    killed = ok : gotKill.Set()
+                                                End Sub
+            manager.StartKillTag(5000, "300833B2DDD9014000000001")
+            Assert.True(gotKill.WaitOne(10000))
+            Assert.True(killed)
             Assert.True(manager.Stop(5000))
             Assert.False(manager.IsConnected)
         End Using

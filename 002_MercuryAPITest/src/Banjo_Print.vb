@@ -376,6 +376,7 @@ Public Class TagObservation
         NewTagObs.IdentKey = Me.IdentKey
         NewTagObs.ObservationDate = Me.ObservationDate
         NewTagObs.mEPCData = Me.mEPCData
+        NewTagObs.mTagId = Me.mTagId
         NewTagObs.RFIDTID = Me.RFIDTID
         NewTagObs.StationName = Me.StationName
         NewTagObs.ObsType = Me.ObsType

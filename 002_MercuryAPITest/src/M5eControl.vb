@@ -19,7 +19,7 @@ Partial Public Class M5eControl
     Protected Const ThreadSleep As Integer = 250
 
     Protected Const KILL_PASSWORD As UInt32 = &HDEADC0DEUI
-    Protected Shared ReadOnly KILL_PASSWORD_ARRAY() As UInt16 = {&H0US, &H0US}
+    Protected Shared ReadOnly KILL_PASSWORD_ARRAY() As UInt16 = {&HDEADUS, &HC0DEUS}
 
     ''' <summary>
     ''' Shared by every connect and by DetectReader. It must be filled before either runs, since For
@@ -680,13 +680,15 @@ Partial Public Class M5eControl
                 RaiseEvent FlashingFWStatus(0, Nothing)
 
                 Thread.Sleep(1000)
-                mMercuryComm.StartBootloader()
+                Dim Result As Boolean = mMercuryComm.StartBootloader()
                 Thread.Sleep(1000)
                 Dim BLVersionOk As Boolean = mMercuryComm.GetBootLoaderVersion()
 
                 RaiseEvent FlashingFWStatus(0, Nothing)
 
-                Dim Result As Boolean = mMercuryComm.EraseFlashSector(CUInt(0), FlashMemorySector.FS_HI_Data)
+                ' Each step runs only if the ones before it succeeded; a failure stops the update
+                ' below, before 100% is reported.
+                Result = Result AndAlso BLVersionOk AndAlso mMercuryComm.EraseFlashSector(CUInt(0), FlashMemorySector.FS_HI_Data)
                 ' The payload is written from offset &H100 in chunks of up to &H1FF00 bytes. A
                 ' full first chunk therefore ends exactly at &H20000 (256 + 130816 = 131072).
                 ' Index advances by each chunk's real length.
@@ -696,7 +698,7 @@ Partial Public Class M5eControl
 
                 RaiseEvent FlashingFWStatus(0, Nothing)
 
-                Do While Not brFirmware.IsEndOfStream()
+                Do While Result AndAlso Not brFirmware.IsEndOfStream()
 
                     Data = brFirmware.ReadBytes(&H1FF00)
 
@@ -708,6 +710,7 @@ Partial Public Class M5eControl
                     ' One frame carries at most 246 data bytes, so the chunk goes out as several writes.
                     For Offset As Integer = 0 To Data.Length - 1 Step 240
                         Result = mMercuryComm.WriteFlashSector(CUInt(BootLoaderCommands.BOOT_WRITE_FLASH), CUInt(Index + Offset), FlashMemorySector.FS_HI_Data, ArrayEx.GetSubset(Data, Offset, Math.Min(240, Data.Length - Offset)))
+                        If Not Result Then Exit Do
                     Next
 
                     Index = CUInt(Index + Data.Length)
@@ -717,6 +720,11 @@ Partial Public Class M5eControl
                     RaiseEvent FlashingFWStatus(CInt((TotalBytesToFlash - brFirmware.BytesRemaining) / TotalBytesToFlash * 100), Nothing)
 
                 Loop
+
+                If Not Result Then
+                    RaiseEvent FlashingFWStatus(0, "Flashing failed, Error Code: " & mMercuryComm.LastStatusCode)
+                    Exit Sub
+                End If
 
                 RaiseEvent FlashingFWStatus(100, Nothing)
 
@@ -1094,7 +1102,7 @@ Partial Public Class M5eControl
         End If
 
         If Result Then
-            Result = mMercuryComm.SetProtocolConfiguration(ProtocolValue.InitialQ, CByte(&H3), Nothing, CByte(4))
+            Result = mMercuryComm.SetProtocolConfiguration(ProtocolValue.InitialQ, CByte(&H3), Nothing, mGen2StartingQ)
         End If
 
         Return Result
@@ -1611,7 +1619,7 @@ Partial Public Class M5eControl
     End Sub
 
     Private Sub FireMassTagWriteResult(TagRec As TagRecord)
-        RaiseEvent MassTagWriteResult(Me, TagRec, False, "The tag correctly written, but did not match what was expected.")
+        RaiseEvent MassTagWriteResult(Me, TagRec, True, Nothing)
 
     End Sub
 

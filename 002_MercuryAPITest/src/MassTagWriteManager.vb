@@ -9,15 +9,14 @@ Public Class MassTagWriteManager
     Dim _IsUnique As Boolean = 1
 
     ''' <summary>
-    ''' Unique mode starts tag memory at PC &amp;H60 with five words. Non-unique mode starts the
-    ''' serial at 999.
+    ''' Tag memory starts at PC &amp;H60 with five words. Non-unique mode starts the serial at
+    ''' 999.
     ''' </summary>
     Sub New(Unique As Boolean)
         MyBase.New()
         _IsUnique = Unique
-        If _IsUnique Then
-            _NextTagEPC = New RenleTro.RFID.EPCglobal.TDS.EPCMemory(&H60, New UInt16(4) {0, 0, 0, 0, &H1234US})
-        Else
+        _NextTagEPC = New RenleTro.RFID.EPCglobal.TDS.EPCMemory(&H60, New UInt16(4) {0, 0, 0, 0, &H1234US})
+        If Not _IsUnique Then
             _CurSerialNumber = 999UL
         End If
 
@@ -70,9 +69,9 @@ Public Class MassTagWriteManager
                         If (tempEPCBytes(curIndex - 2) And &HFF) > &H7F Then
                             If tempEPCBytes(curIndex - 2) = &HFF Then
                                 tempEPCBytes(curIndex - 2) = &H0
-                                tempEPCBytes(8) += &H1
+                                tempEPCBytes(curIndex - 3) += &H1
                             Else
-                                tempEPCBytes(curIndex - 2) += (tempEPCBytes(curIndex - 3) And &HFF)
+                                tempEPCBytes(curIndex - 2) += &H1
                             End If
                         Else
                             tempEPCBytes(curIndex - 2) += &H1

@@ -92,7 +92,9 @@ Namespace Global.App.Holders
             Dim result As Boolean = ResourceReader.ReadInt32(10736) <> 0
             response = Nothing
             ' clear the log so we only get response data
-            _responses.Clear()
+            SyncLock _responses
+                _responses.Clear()
+            End SyncLock
             If SendRaw(StringTable.ReadString(17062)) Then
                 response = WaitForMessage(ResourceReader.ReadInt32(10740))
                 result = (If(String.IsNullOrEmpty(response), 1, 0) = ResourceReader.ReadInt32(10744))
@@ -117,6 +119,10 @@ Namespace Global.App.Holders
 
         Public Function SendCommand(json As String) As String
             Dim command As String = StringTable.ReadString(17076) & json
+            ' clear the log so we only get response data
+            SyncLock _responses
+                _responses.Clear()
+            End SyncLock
             ' ProcessData reads this flag on the receive thread. It is set before sending and
             ' reset after the wait, even when the wait times out.
             _multiline = ResourceReader.ReadInt32(10764) <> 0
@@ -133,7 +139,9 @@ Namespace Global.App.Holders
             Dim secondLine As String = Nothing
             Dim thirdLine As String = Nothing
             ' clear the log so we only get response data
-            _responses.Clear()
+            SyncLock _responses
+                _responses.Clear()
+            End SyncLock
             If SendRaw(StringTable.ReadString(17081)) Then
                 firstLine = WaitForMessage(ResourceReader.ReadInt32(10780))
                 ' Each later line is awaited only if the one before arrived, so a silent reader
@@ -156,7 +164,9 @@ Namespace Global.App.Holders
             If Not IsConnected Then Throw New Exception(StringTable.ReadString(17088))
             Try
                 ' clear the log so we only get response data
-                _responses.Clear()
+                SyncLock _responses
+                    _responses.Clear()
+                End SyncLock
                 SendRaw(StringTable.ReadString(17141))
                 message = WaitForMessage(ResourceReader.ReadInt32(10820))
             Catch ex As Exception
@@ -179,7 +189,9 @@ Namespace Global.App.Holders
                 End If
             End While
             timer.Dispose()
-            Return _responses.Dequeue
+            SyncLock _responses
+                Return _responses.Dequeue
+            End SyncLock
         End Function
 
         Private Sub OnTimeout(state As Object)
@@ -240,15 +252,17 @@ Namespace Global.App.Holders
                         End If
                     Case ResourceReader.ReadInt32(10920)
                         If _multiline Then
-                            ' In multiline mode this byte starts a new reply only when it is the
-                            ' first byte of the received chunk. Anywhere else it is kept as part
-                            ' of the current reply.
-                            If index = 0 Then
+                            ' In multiline mode this byte starts a new reply when it is the first
+                            ' byte of the received chunk or no reply is open. Anywhere else it is
+                            ' kept as part of the current reply.
+                            If index = 0 OrElse _responseBuilder Is Nothing Then
                                 If _responseBuilder IsNot Nothing Then EnqueueResponse(_responseBuilder.ToString)
                                 _responseBuilder = New System.Text.StringBuilder()
                             End If
                             _responseBuilder.Append(Convert.ToChar(value))
                         Else
+                            ' With no reply open, this byte opens one.
+                            If _responseBuilder Is Nothing Then _responseBuilder = New System.Text.StringBuilder()
                             _responseBuilder.Append(Convert.ToChar(value))
                         End If
                     Case ResourceReader.ReadInt32(10924)
@@ -275,11 +289,13 @@ Namespace Global.App.Holders
         Private Sub EnqueueResponse(response As String)
             Logger.Log(CType(ResourceReader.ReadInt32(10940), Logger.LogLevel), StringTable.ReadString(17381), response)
             ' The queue is bounded: at capacity the oldest reply is dropped to make room for the
-            ' new one.
-            If _responses.Count >= ResourceReader.ReadInt32(10952) Then
-                Dim discarded As String = _responses.Dequeue
-            End If
-            _responses.Enqueue(response)
+            ' new one. The caller's thread clears and dequeues it too, so each change holds its lock.
+            SyncLock _responses
+                If _responses.Count >= ResourceReader.ReadInt32(10952) Then
+                    Dim discarded As String = _responses.Dequeue
+                End If
+                _responses.Enqueue(response)
+            End SyncLock
         End Sub
 
         Private Sub ProcessJson(json As String)
