@@ -36,8 +36,27 @@ Public Class ToolScreenTests
     End Sub
 
     <Fact>
+    Public Sub SearchHighlightsTheTagDoubleClickedInTheList()
+        Using usb As New UsbReader(ProgramTests.Tag1, ProgramTests.Tag2), form As New frmSearch()
+            form.Show()
+            Assert.True(WaitFor(Function() form.dgvTagList.Rows.Count = 2, 20000))
+            Dim doubleClick = GetType(Windows.Forms.DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            doubleClick.Invoke(form.dgvTagList, {New Windows.Forms.DataGridViewCellEventArgs(0, 1)})
+            Assert.True(WaitFor(Function() form.dgvTagList.SelectedRows.Count = 1 AndAlso CStr(form.dgvTagList.SelectedRows(0).Cells(0).Value) = "300833B2DDD9014000000002"))
+            form.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FlashFirmwareWritesTheWholeImageToTheReader()
         Using usb As New UsbReader(ProgramTests.Tag1)
+            ' A reader older than the model's minimum can be flashed from the screen.
+            usb.Field.Sim.FirmwareVersion = &H1010400UI
+            Using form As New frmFlashFirmware()
+                form.Show()
+                Assert.True(WaitFor(Function() form.btnFlashFirmware.Enabled, 20000))
+                form.Close()
+            End Using
             Dim manager As New M5eControl() With {.SerialNumber = UsbReader.Serial}
             Dim done As New ManualResetEvent(False)
             AddHandler manager.FlashingFWStatus, Sub(percent, message) If percent = 100 Then done.Set()

@@ -119,11 +119,11 @@ Public Class Form1
 
                 grpTagRead.Enabled = False
 
+                ' Query Reader Properties & display on form, while the reader is still open
+                DisplayProperties()
+
                 ClosePort()
                 btnConnect.Text = "Connect"
-
-                ' Query Reader Properties & display on form
-                DisplayProperties()
 
                 cboPort.Enabled = True
                 btnWriteID.Enabled = False

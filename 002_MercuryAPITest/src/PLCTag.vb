@@ -17,11 +17,14 @@ Public Class PLCTag
       If (TagType = GetType(Boolean)) Then
         DidChange = (TagVal <> Value)
       ElseIf (TagType = GetType(Integer())) Then
-        For i As Integer = 0 To 1
+        DidChange = (TagVal.Length <> Value.Length)
+        For i As Integer = 0 To Math.Min(TagVal.Length, Value.Length) - 1
           If (TagVal(i) <> Value(i)) Then
             DidChange = True
           End If
         Next
+      Else
+        DidChange = Not Equals(TagVal, Value)
       End If
     Else
       DidChange = True

@@ -133,6 +133,9 @@ Public Class ZebraPrinterControl
     End Property
 
     Function SetCommPort(PortName As String, BaudRate As Integer, Parity As IO.Ports.Parity, DataBits As Integer, StopBits As IO.Ports.StopBits, Handshake As IO.Ports.Handshake) As Boolean
+        ' The IP address is cleared so Connect takes the serial path, as SetIPAddress clears the
+        ' port name.
+        mIPAddress = Nothing
         mPortName = PortName
         mBaudRate = BaudRate
         Return True

@@ -125,6 +125,7 @@ Public Class frmFlashFirmware
                 If M5eControl.DetectReader(portName, baudRate) Then
                     ConnectSerialReader(portName)
                     readerFound = True
+                    Exit For
                 End If
             Next
         End If
@@ -263,8 +264,8 @@ Public Class frmFlashFirmware
                 Select Case versionResult
                     Case 0 ' current firmware and FlashFirmware are the same
                         tempText = "SB07 Firmware Version: Current"
-                        ' Only an exact match enables flashing. Older and Newer leave the button
-                        ' as it was.
+                        ' A match or an older firmware enables flashing. Newer leaves the button as
+                        ' it was.
                         btnFlashFirmware.Enabled = True
                         tempLabel.BackColor = Color.LightGreen
                         tempFwLabel.BackColor = Color.LightGreen
@@ -274,6 +275,7 @@ Public Class frmFlashFirmware
                         tempFwLabel.BackColor = Color.Yellow
                     Case -1 ' current firmware is older version than FlashFirmware version
                         tempText = "SB07 Firmware Version: Older"
+                        btnFlashFirmware.Enabled = True
                         tempLabel.BackColor = Color.Yellow
                         tempFwLabel.BackColor = Color.Yellow
                 End Select

@@ -156,6 +156,7 @@ Public Class frmResetCALVENEXCodes
         ' Any earlier connection is disconnected before it is replaced, so only one port is held.
         If (FTUSBConn IsNot Nothing) Then
             FTUSBConn.Disconnect()
+            FTUSBConn.Dispose()
             FTUSBConn = Nothing
         End If
 

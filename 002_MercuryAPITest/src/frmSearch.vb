@@ -111,7 +111,8 @@ Public Class frmSearch
     End Sub
 
     Private Sub dgvTagList_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvTagList.CellDoubleClick
-        If e.ColumnIndex = 0 Then
+        ' A header cell has row index -1 and names no tag.
+        If e.ColumnIndex = 0 AndAlso e.RowIndex >= 0 Then
             m_tagFilter = CStr(dgvTagList.Rows(e.RowIndex).Cells(0).Value)
         End If
     End Sub
