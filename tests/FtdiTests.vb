@@ -65,6 +65,15 @@ Public Class FtdiTests
                 Assert.False(link.IsConnected)
                 Assert.False(link.Port.IsConnected)
                 link.Dispose()
+                ' A Disconnect straight after Connect still stops the port's monitor thread.
+                Dim port As New FTDIUSBPort()
+                Dim cycles = Tasks.Task.Run(Sub()
+                                                For i = 1 To 10
+                                                    port.Connect("RDR12345")
+                                                    port.Disconnect()
+                                                Next
+                                            End Sub)
+                Assert.True(cycles.Wait(20000))
             End Using
         End Using
         Environment.SetEnvironmentVariable("FTD2XX_SIM_ADDR", Nothing)

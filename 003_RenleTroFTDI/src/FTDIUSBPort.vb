@@ -227,6 +227,8 @@ Public Class FTDIUSBPort
             classSyncronization = New AutoResetEvent(False)
             ftStatus = FT_SetEventNotification(ftHandle, 1, classSyncronization)
             PollQueue = ftStatus <> FTDI.StatusCode.OK
+            ' Cleared before the thread starts, so a Disconnect that follows at once still stops it.
+            StopNow = False
             loopThread = New Thread(AddressOf ThreadLoop)
             loopThread.Name = "Threaded Loop"
             loopThread.Start()
@@ -243,6 +245,7 @@ Public Class FTDIUSBPort
             classSyncronization = New AutoResetEvent(False)
             ftStatus = FT_SetEventNotification(ftHandle, 1, classSyncronization)
             PollQueue = ftStatus <> FTDI.StatusCode.OK
+            StopNow = False
             loopThread = New Thread(AddressOf ThreadLoop)
             loopThread.Name = "Threaded Loop"
             loopThread.Start()
@@ -264,6 +267,7 @@ Public Class FTDIUSBPort
         ftStatus = FT_Close(ftHandle)
         ftHandle = IntPtr.Zero
         IsOpen = False
+        If classSyncronization IsNot Nothing Then classSyncronization.Dispose()
     End Sub
 
     Public Sub DiscardOutBuffer()
@@ -364,13 +368,16 @@ Public Class FTDIUSBPort
             If ftStatus = FTDI.StatusCode.OK Then
 
                 ' Bytes land at buffer(offset) onward. The rest of buffer is left as it was.
-                System.Array.Copy(hardwareBuffer, 0, buffer, offset, NumberOfBytesToRead)
+                System.Array.Copy(hardwareBuffer, 0, buffer, offset, BytesRead)
 
+            Else
+                BytesRead = 0
             End If
 
 
         End If
-        Return CInt(NumberOfBytesToRead)
+        ' The count is what the driver copied, which can be fewer than were queued.
+        Return CInt(BytesRead)
 
     End Function
 
@@ -618,10 +625,6 @@ Public Class FTDIUSBPort
         ' Kept local so that background polling never overwrites the status that
         ' LastStatusCode reports to callers.
         Dim ftStatus As FTDI.StatusCode = FTDI.StatusCode.OTHER_ERROR
-
-        ' Cleared at the start of every run so that a port connected again after Disconnect
-        ' loops again.
-        StopNow = False
 
         While Not StopNow
             ' WaitOne returns either when the driver signals or after POLL_INTERVAL_MS. The
