@@ -19,7 +19,7 @@ Partial Public Class M5eControl
     Protected Const ThreadSleep As Integer = 250
 
     Protected Const KILL_PASSWORD As UInt32 = &HDEADC0DEUI
-    Protected Shared ReadOnly KILL_PASSWORD_ARRAY() As UInt16 = {&HDEADUS, &HC0DEUS}
+    Protected Shared ReadOnly KILL_PASSWORD_ARRAY() As UInt16 = {CUShort(KILL_PASSWORD >> 16), CUShort(KILL_PASSWORD And &HFFFFUI)}
 
     ''' <summary>
     ''' Shared by every connect and by DetectReader. It must be filled before either runs, since For

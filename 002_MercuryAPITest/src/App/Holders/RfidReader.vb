@@ -92,9 +92,7 @@ Namespace Global.App.Holders
             Dim result As Boolean = ResourceReader.ReadInt32(10736) <> 0
             response = Nothing
             ' clear the log so we only get response data
-            SyncLock _responses
-                _responses.Clear()
-            End SyncLock
+            ClearResponses()
             If SendRaw(StringTable.ReadString(17062)) Then
                 response = WaitForMessage(ResourceReader.ReadInt32(10740))
                 result = (If(String.IsNullOrEmpty(response), 1, 0) = ResourceReader.ReadInt32(10744))
@@ -120,9 +118,7 @@ Namespace Global.App.Holders
         Public Function SendCommand(json As String) As String
             Dim command As String = StringTable.ReadString(17076) & json
             ' clear the log so we only get response data
-            SyncLock _responses
-                _responses.Clear()
-            End SyncLock
+            ClearResponses()
             ' ProcessData reads this flag on the receive thread. It is set before sending and
             ' reset after the wait, even when the wait times out.
             _multiline = ResourceReader.ReadInt32(10764) <> 0
@@ -139,9 +135,7 @@ Namespace Global.App.Holders
             Dim secondLine As String = Nothing
             Dim thirdLine As String = Nothing
             ' clear the log so we only get response data
-            SyncLock _responses
-                _responses.Clear()
-            End SyncLock
+            ClearResponses()
             If SendRaw(StringTable.ReadString(17081)) Then
                 firstLine = WaitForMessage(ResourceReader.ReadInt32(10780))
                 ' Each later line is awaited only if the one before arrived, so a silent reader
@@ -164,9 +158,7 @@ Namespace Global.App.Holders
             If Not IsConnected Then Throw New Exception(StringTable.ReadString(17088))
             Try
                 ' clear the log so we only get response data
-                SyncLock _responses
-                    _responses.Clear()
-                End SyncLock
+                ClearResponses()
                 SendRaw(StringTable.ReadString(17141))
                 message = WaitForMessage(ResourceReader.ReadInt32(10820))
             Catch ex As Exception
@@ -284,6 +276,12 @@ Namespace Global.App.Holders
                         End If
                 End Select
             Next
+        End Sub
+
+        Private Sub ClearResponses()
+            SyncLock _responses
+                _responses.Clear()
+            End SyncLock
         End Sub
 
         Private Sub EnqueueResponse(response As String)
