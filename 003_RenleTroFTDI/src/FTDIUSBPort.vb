@@ -77,11 +77,11 @@ Public Class FTDIUSBPort
                 Throw New IO.IOException("FTDI Device is not connected.")
             End If
 
-            Dim U As UInt32 = 0
+            Dim RxBytes As UInt32 = 0
 
-            ftStatus = FT_GetQueueStatus(ftHandle, U)
+            ftStatus = FT_GetQueueStatus(ftHandle, RxBytes)
 
-            Return CInt(U)
+            Return CInt(RxBytes)
         End Get
     End Property
 
@@ -152,8 +152,7 @@ Public Class FTDIUSBPort
     Public Shared Function FindByID(USB_VID_PID As UInt32, ByRef Device As DeviceInfo) As Boolean
         Dim devices As List(Of DeviceInfo) = New List(Of DeviceInfo)
         Device = Nothing
-        Dim ftStatus As FTDI.StatusCode = FTDI.StatusCode.OK
-        If GetDeviceList(devices, ftStatus) Then
+        If GetDeviceList(devices) Then
             If (devices.Count > 0) Then
                 For Each searchDevice As DeviceInfo In devices
                     If searchDevice.ID = USB_VID_PID Then
@@ -169,8 +168,7 @@ Public Class FTDIUSBPort
     Public Shared Function FindByDescription(USB_Description As String, ByRef Device As DeviceInfo) As Boolean
         Dim devices As List(Of DeviceInfo) = New List(Of DeviceInfo)
         Device = Nothing
-        Dim ftStatus As FTDI.StatusCode = FTDI.StatusCode.OK
-        If GetDeviceList(devices, ftStatus) Then
+        If GetDeviceList(devices) Then
             If (devices.Count > 0) Then
                 For Each searchDevice As DeviceInfo In devices
                     ' The comparison ignores case. The first match in list order wins.
@@ -187,8 +185,7 @@ Public Class FTDIUSBPort
     Public Shared Function FindBySerialNumber(SerialNumber As String, ByRef Device As DeviceInfo) As Boolean
         Dim devices As List(Of DeviceInfo) = New List(Of DeviceInfo)
         Device = Nothing
-        Dim ftStatus As FTDI.StatusCode = FTDI.StatusCode.OK
-        If GetDeviceList(devices, ftStatus) Then
+        If GetDeviceList(devices) Then
             If (devices.Count > 0) Then
                 For Each searchDevice As DeviceInfo In devices
                     ' Serial numbers are compared without regard to case. The first match in
@@ -632,9 +629,7 @@ Public Class FTDIUSBPort
             ' The AutoResetEvent clears itself on return, so several signals during one pass
             ' wake the loop only once.
             If classSyncronization.WaitOne(POLL_INTERVAL_MS, False) OrElse PollQueue Then
-                SyncLock New Object
-                    ftStatus = FT_GetQueueStatus(ftHandle, RxBytes)
-                End SyncLock
+                ftStatus = FT_GetQueueStatus(ftHandle, RxBytes)
 
                 ' The count is taken at the moment of the signal. Handlers may find more or
                 ' fewer bytes queued by the time they call Read. A wake with fewer than
