@@ -5,7 +5,6 @@ Imports RenleTro.Logger
 Imports RenleTro.Utility
 Imports RenleTro.Communications
 Imports RenleTro.RFID.ThingMagic.C1G2
-Imports TM = RenleTro.RFID.ThingMagic
 
 #End Region
 
@@ -403,7 +402,7 @@ Public Class MercuryComm
         ' happens only if a rate above 115200 was set earlier.
         mMe.ConnectEthernet(IPAddress, Port)
 
-        Dim connected As Boolean = FinishConnect()
+        FinishConnect()
     End Sub
 
     ''' <summary>
@@ -479,7 +478,7 @@ Public Class MercuryComm
 
 
     ''' <summary>
-    ''' ReadMercuryRegion Flash Memory
+    ''' Reads Mercury Flash Memory
     ''' </summary>
     ''' <param name="Sector"></param>
     ''' <param name="StartAddress"></param>
@@ -1052,7 +1051,7 @@ Public Class MercuryComm
         ' The layout matches ReadTagMultipleWithData, but the access password and filter bytes
         ' sit between the timeout and the read options. Filter bytes are written only when
         ' UsePointers is set.
-        CmdPayload.WriteUInt8(CType(TagFilter.SelectOptions, Byte))
+        CmdPayload.WriteUInt8(TagFilter.SelectOptions)
         CmdPayload.WriteUInt16(SearchFlags Or SelectionRequired)
         CmdPayload.WriteUInt16(Timeout_ms)
         CmdPayload.WriteUInt32(AccessPassword) 'Access Password
@@ -1272,7 +1271,7 @@ Public Class MercuryComm
         'Build CMD Message
         Dim CmdPayload As New ByteWriter
         CmdPayload.WriteUInt16(Timeout_ms)
-        CmdPayload.WriteUInt8(CType(TagFilter.SelectOptions, Byte))
+        CmdPayload.WriteUInt8(TagFilter.SelectOptions)
         CmdPayload.WriteUInt32(WordPointer)
         CmdPayload.WriteUInt8(CType(Bank, Byte)) 'Bank to Write to
         CmdPayload.WriteUInt32(AccessPassword)
@@ -1372,7 +1371,7 @@ Public Class MercuryComm
         ' The payload is search flags, select option, kill password and one zero byte, then
         ' filter bytes only when UsePointers is set.
         CmdPayload.WriteUInt16(Selection)
-        CmdPayload.WriteUInt8(CType(TagFilter.SelectOptions, Byte))
+        CmdPayload.WriteUInt8(TagFilter.SelectOptions)
         CmdPayload.WriteUInt32(KillPassword)
         CmdPayload.WriteUInt8(0)
         If TagFilter.UsePointers Then
@@ -1402,7 +1401,7 @@ Public Class MercuryComm
         Dim Rsp As MercuryRspFrame = Nothing
 
         'Check that we are trying to lock a single tag, not multiple
-        If CType(TagFilter.SelectOptions, Byte) = 0 Then
+        If TagFilter.SelectOptions = 0 Then
             Throw New ArgumentException("Cannot lock a tag until it has been selected")
         End If
 
@@ -1411,7 +1410,7 @@ Public Class MercuryComm
         ' The payload is timeout, select option, access password, mask bits and action bits,
         ' then filter bytes only when UsePointers is set.
         CmdPayload.WriteUInt16(Timeout_ms)
-        CmdPayload.WriteUInt8(CType(TagFilter.SelectOptions, Byte))
+        CmdPayload.WriteUInt8(TagFilter.SelectOptions)
         CmdPayload.WriteUInt32(AccessPassword)
         CmdPayload.WriteUInt16(MaskBits)
         CmdPayload.WriteUInt16(ActionBits)
@@ -2226,7 +2225,7 @@ Public Class MercuryComm
     ''' Sends a mercury command, and listens for a response.
     ''' </summary>
     ''' <param name="Cmd">Formatted Command Frame to be used.</param>
-    ''' <param name="Rsp">Response from the MercuryRegion.</param>
+    ''' <param name="Rsp">Response from the Mercury module.</param>
     ''' <returns>True = Success; False = Fail</returns>
     ''' <remarks>Use ME.NewCMD() to create Cmd.</remarks>
     Protected Function TxCmdRxRsp(ByVal Cmd As MercuryCmdFrame, ByRef Rsp As MercuryRspFrame, _

@@ -68,7 +68,7 @@ Public Class MercuryFrame
         Dim Bytes() As Byte = Writer.GetBytes()
         ' The CRC covers the length, command, status and data, but not the &HFF address byte
         ' written below.
-        Dim CRC As UInt16 = RenleTro.RFID.ThingMagic.MercuryFrame.CalcCRC(Bytes)
+        Dim CRC As UInt16 = CalcCRC(Bytes)
 
         ' Construct bytes
         Writer = New RenleTro.Utility.ByteWriter()
@@ -86,9 +86,9 @@ Public Class MercuryFrame
             ' Example: 3 data bytes give 12 with status and 10 without. The Byte result caps data
             ' at 246 bytes with status and 248 without.
             If mStatusAvailable = True Then
-                Length = &H2 + mData.Length + &H7
+                Length = 2 + mData.Length + mnOverheadBytes
             Else
-                Length = &H0 + mData.Length + &H7
+                Length = mData.Length + mnOverheadBytes
             End If
         End Get
     End Property
@@ -112,7 +112,7 @@ Public Class MercuryFrame
     End Sub
 
     Public Sub SetData(ByVal Data() As Byte, ByVal Length As Integer)
-        Me.SetData(Data, &H0, Length)
+        Me.SetData(Data, 0, Length)
     End Sub
 
     Public Sub SetData(ByVal Data() As Byte, ByVal Index As Integer, ByVal Length As Integer)
@@ -137,11 +137,11 @@ Public Class MercuryFrame
 
 #Region " Shared Functions "
     Public Shared Function CalcCRC(ByVal Bytes() As Byte) As UInt16
-        Return RenleTro.RFID.ThingMagic.MercuryFrame.CalcCRC(Bytes, &H0, Bytes.Length)
+        Return CalcCRC(Bytes, 0, Bytes.Length)
     End Function
 
     Public Shared Function CalcCRC(ByVal Bytes() As Byte, ByVal Count As Integer) As UInt16
-        Return RenleTro.RFID.ThingMagic.MercuryFrame.CalcCRC(Bytes, &H0, Count)
+        Return CalcCRC(Bytes, 0, Count)
     End Function
 
     Public Shared Function CalcCRC(ByVal Bytes() As Byte, ByVal Offset As Integer, ByVal Count As Integer) As UInt16
@@ -208,7 +208,7 @@ Public Class MercuryFrame
     Public Shared Function Parse(ByRef Data() As Byte, ByVal IsReply As Boolean) As MercuryFrame
         ' The smallest frame is 5 bytes: address, length, command and two CRC bytes. A reply adds
         ' two status bytes, giving 7.
-        Dim MinimumMessageLength As Integer = CInt(IIf(IsReply, CByte(7), CByte(5)))
+        Dim MinimumMessageLength As Integer = If(IsReply, 7, 5)
         If Data Is Nothing OrElse Data.Length < MinimumMessageLength Then Return Nothing
 
         Dim Result As MercuryFrame = New MercuryFrame()
@@ -253,7 +253,7 @@ Public Class MercuryFrame
 
         '-- Remove the frame from the Data Array..
         Dim FrameLength As Integer = CInt(Reader.Length - Reader.Offset)
-        Dim BytesRemaining As Byte() = New Byte(FrameLength - 1 + 1 - 1) {}
+        Dim BytesRemaining As Byte() = New Byte(FrameLength - 1) {}
 
         If FrameLength > 0 Then
             Buffer.BlockCopy(Data, CInt(Reader.Offset), BytesRemaining, 0, FrameLength)

@@ -1,14 +1,13 @@
 Public Class MercuryRspFrame : Inherits MercuryFrame
     ''' <summary>
-    ''' Address is stored as the command code. The status flag is set, so GetFrameBytes writes
-    ''' Status after the command.
+    ''' The status flag is set, so GetFrameBytes writes Status after the command.
     ''' </summary>
-    Public Sub New(ByVal Address As Byte, ByVal Status As UInt16)
-        MyBase.New(Address, Status)
+    Public Sub New(ByVal Cmd As Byte, ByVal Status As UInt16)
+        MyBase.New(Cmd, Status)
     End Sub
 
-    Public Sub New(ByVal Address As Byte, ByVal Status As UInt16, ByVal Data As Byte())
-        MyBase.New(Address, Status, Data)
+    Public Sub New(ByVal Cmd As Byte, ByVal Status As UInt16, ByVal Data As Byte())
+        MyBase.New(Cmd, Status, Data)
     End Sub
 
     Public Sub New(ByVal Frame As MercuryFrame)
