@@ -320,20 +320,20 @@ Partial Public Class frmBanjoWrite
 
     Private Sub OnPasteTextClick(sender As Object, e As EventArgs) Handles Button3.Click
 
-        If SlotHolder060.Invoke(SelfHolder1432.Apply(CheckBoxSource.Apply(Me))) Then
-            SelfHolder1102.Invoke()
+        If String.IsNullOrEmpty(lblTagUniqueID.Text) Then
+            Clipboard.Clear()
         Else
-            SlotHolder121.Invoke(SelfHolder1432.Apply(CheckBoxSource.Apply(Me)), ResourceReader.ReadInt32(3104))
+            Clipboard.SetText(lblTagUniqueID.Text, ResourceReader.ReadInt32(3104))
         End If
 
 
     End Sub
     Private Sub OnPasteDataClick(sender As Object, e As EventArgs) Handles Button4.Click
 
-        If SlotHolder060.Invoke(SelfHolder1432.Apply(SingletonHolder030.Apply(Me))) Then
-            SelfHolder1102.Invoke()
+        If String.IsNullOrEmpty(lblPrintTagId.Text) Then
+            Clipboard.Clear()
         Else
-            SlotHolder121.Invoke(SelfHolder1432.Apply(SingletonHolder030.Apply(Me)), ResourceReader.ReadInt32(3108))
+            Clipboard.SetText(lblPrintTagId.Text, ResourceReader.ReadInt32(3108))
         End If
 
     End Sub
@@ -348,61 +348,61 @@ Partial Public Class frmBanjoWrite
                                     tagId As String)
 
         ' And does not short-circuit, so the check on tagId runs even when tagScanned is False.
-        If tagScanned And (If(InstanceHolder083.Invoke(tagId), 1, 0) = ResourceReader.ReadInt32(3112)) Then
+        If tagScanned And (If(String.IsNullOrEmpty(tagId), 1, 0) = ResourceReader.ReadInt32(3112)) Then
 
             Dim loglrec = PrintLogLookup.Invoke(tagId)
-            ' A missing log record is logged with the tag id and replaced by the
-            ' SingletonHolder010 result before the status line is logged.
+            ' A missing log record is logged with the tag id and replaced by an empty
+            ' record before the status line is logged.
             If loglrec Is Nothing Then
                 ' VB array bounds are upper indexes, so a count of 2 gives slots 0 and 1. The
                 ' index written next must be below the count.
                 Dim logArgs As Object() = New Object(ResourceReader.ReadInt32(3120) - 1) {}
                 logArgs(ResourceReader.ReadInt32(3124)) = tagId
-                Holder020.Invoke(ResourceReader.ReadInt32(3116), StringTable.ReadString(8982), logArgs)
-                loglrec = SingletonHolder010.Invoke()
+                Logger.Log(ResourceReader.ReadInt32(3116), StringTable.ReadString(8982), logArgs)
+                loglrec = New RfidLogRecord()
             End If
             Dim statusArgs As Object() = New Object(ResourceReader.ReadInt32(3132) - 1) {}
-            statusArgs(ResourceReader.ReadInt32(3136)) = SingletonHolder125.Apply(loglrec)
-            SingletonHolder0552.Invoke(ResourceReader.ReadInt32(3128), StringTable.ReadString(9045), statusArgs)
-            If loglrec IsNot Nothing And Holder126.Invoke(loglrec.RFIDStatus, StringTable.ReadString(9090), ResourceReader.ReadInt32(3140)) = ResourceReader.ReadInt32(3144) Then
+            statusArgs(ResourceReader.ReadInt32(3136)) = loglrec.ToString()
+            Logger.Log(ResourceReader.ReadInt32(3128), StringTable.ReadString(9045), statusArgs)
+            If loglrec IsNot Nothing And String.Compare(loglrec.RFIDStatus, StringTable.ReadString(9090), CType(ResourceReader.ReadInt32(3140), StringComparison)) = ResourceReader.ReadInt32(3144) Then
                 'This was a successfull encode
 
                 'bubble a printcounter
                 _printRun.PrintedQty += ResourceReader.ReadInt32(3148)
 
                 'record fact of encode
-                Dim tob = TagObservationFactory.Invoke()
+                Dim tob = New TagObservation()
                 tob.Antenna = ResourceReader.ReadInt32(3152)
 
                 With tob
 
-                    .ObservationDate = InstanceHolder076.Invoke()
+                    .ObservationDate = Date.Now
                     .ObsType = ResourceReader.ReadInt32(3156)
 
                 End With
 
                 'write an Observation
-                SelfHolder1122.Apply(tob, _currentFilter)
+                tob.writeActuator(_currentFilter)
 
                 'and save
-                SlotHolder133.Invoke(tob)
+                Banjo_DBManager.LogTagObservation(tob)
 
                 'update UI
-                InstanceHolder001.Apply(SplitSource.Apply(Me), _printRun.PrintedQty)
+                SetProgress(_printRun.PrintedQty)
 
-                SelfHolder144.Apply(Holder144.Apply(Me), SelfHolder089.Invoke())
+                pnlPrintStatusNotification.BackColor = Color.LightGreen
 
                 'close out?
-                If SelfHolder074.Apply(_printRun) Then
+                If _printRun.IsDone() Then
 
                     ' The run is complete. The level, print button and button bar are all set
                     ' before the completion message is shown.
                     _printingLevel = ResourceReader.ReadInt32(3160)
 
-                    SelfHolder144.Apply(Holder144.Apply(Me), SelfHolder089.Invoke())
+                    pnlPrintStatusNotification.BackColor = Color.LightGreen
 
-                    Holder136.Apply(PrintButtonLocator.Apply(Me), ResourceReader.ReadInt32(3164))
-                    Holder136.Apply(ButtonBarSource.Apply(Me), ResourceReader.ReadInt32(3168))
+                    btnPrintPause.Enabled = ResourceReader.ReadInt32(3164)
+                    btnPrintCancel.Enabled = ResourceReader.ReadInt32(3168)
 
                     'show some message!
                     ShowMessage(StringTable.ReadString(9107), ResourceReader.ReadInt32(3172), ResourceReader.ReadInt32(3176),
@@ -412,7 +412,7 @@ Partial Public Class frmBanjoWrite
                     ' The progress text is built from PrintedQty against PrintQuantity. The next
                     ' tag goes out only when _printingLevel matches; otherwise
                     ' OnPrintingLevelChanged sends it later.
-                    Holder099.Apply(ListSource.Apply(Me), SelfHolder011.Invoke(StringTable.ReadString(9144), _printRun.PrintedQty + ResourceReader.ReadInt32(3188), _printRun.PrintQuantity))
+                    lblPrintingLabels.Text = String.Format(StringTable.ReadString(9144), _printRun.PrintedQty + ResourceReader.ReadInt32(3188), _printRun.PrintQuantity)
 
                     'print again?
                     If _printingLevel = ResourceReader.ReadInt32(3192) Then
@@ -423,7 +423,7 @@ Partial Public Class frmBanjoWrite
             Else 'Write failed
                 ' No further tag is sent from this path.
                 _printingLevel = ResourceReader.ReadInt32(3196)
-                SelfHolder144.Apply(Holder144.Apply(Me), Holder088.Invoke())
+                pnlPrintStatusNotification.BackColor = Color.Red
 
                 ShowMessage(StringTable.ReadString(9197), ResourceReader.ReadInt32(3200), ResourceReader.ReadInt32(3204),
                 ResourceReader.ReadInt32(3208), ResourceReader.ReadInt32(3212))
@@ -434,9 +434,9 @@ Partial Public Class frmBanjoWrite
 
             ' Unlike a failed write, this path also resets the print button and the button bar.
             _printingLevel = ResourceReader.ReadInt32(3216)
-            SelfHolder144.Apply(Holder144.Apply(Me), Holder088.Invoke())
-            Holder136.Apply(PrintButtonLocator.Apply(Me), ResourceReader.ReadInt32(3220))
-            Holder136.Apply(ButtonBarSource.Apply(Me), ResourceReader.ReadInt32(3224))
+            pnlPrintStatusNotification.BackColor = Color.Red
+            btnPrintPause.Enabled = ResourceReader.ReadInt32(3220)
+            btnPrintCancel.Enabled = ResourceReader.ReadInt32(3224)
 
             ShowMessage(StringTable.ReadString(9329), ResourceReader.ReadInt32(3228), ResourceReader.ReadInt32(3232),
             ResourceReader.ReadInt32(3236), ResourceReader.ReadInt32(3240))
@@ -449,40 +449,40 @@ Partial Public Class frmBanjoWrite
     Private Sub OnQuantityChanged(sender As Object, e As EventArgs) Handles btnPrintStart.Click
 
         'validate input against filelen, maxqty
-        Dim quantity As Integer = SingletonHolder0592.Invoke(SelfHolder140.Apply(SingletonHolder0702.Apply(Me)))
+        Dim quantity As Integer = Integer.Parse(txtPrintQty.Text)
 
         ' UShort + Integer is evaluated as Integer, so the sum does not wrap at 65535. A rejected
         ' quantity leaves the current run untouched.
         If _configuredLimit + quantity > ResourceReader.ReadInt32(3244) Then
-            SingletonHolder019.Invoke(SelfHolder112.Invoke(StringTable.ReadString(9392), CUShort(ResourceReader.ReadInt32(3248))),
-              StringTable.ReadString(9489), ResourceReader.ReadInt32(3252), ResourceReader.ReadInt32(3256))
+            MessageBox.Show(String.Format(StringTable.ReadString(9392), CUShort(ResourceReader.ReadInt32(3248))),
+              StringTable.ReadString(9489), CType(ResourceReader.ReadInt32(3252), MessageBoxButtons), CType(ResourceReader.ReadInt32(3256), MessageBoxIcon))
             Exit Sub
         End If
 
         ' Replaces any run in progress, and its PrintedQty is dropped with it.
-        _printRun = Holder077.Invoke(quantity)
+        _printRun = New Banjo_PrintRun(quantity)
 
         ResetPrintState()
 
         'setup WriteTarget
-        Holder082.Apply(_tagManager, SelfHolder140.Apply(SingletonHolder0262.Apply(Me)))
+        _tagManager.PartNumber = txtWritePartNumber.Text
 
         '  enable other components as user selects the entry type
-        Holder136.Apply(MaskedTextSource.Apply(Me), ResourceReader.ReadInt32(3260))
+        btnPrintStart.Enabled = ResourceReader.ReadInt32(3260)
         '  disable import methods
-        ButtonTextSetter.Apply(PrintButtonLocator.Apply(Me), StringTable.ReadString(7596))
-        Holder136.Apply(PrintButtonLocator.Apply(Me), ResourceReader.ReadInt32(3264))
+        btnPrintPause.Text = StringTable.ReadString(7596)
+        btnPrintPause.Enabled = ResourceReader.ReadInt32(3264)
         '  allow keyboard input
-        Holder136.Apply(ButtonBarSource.Apply(Me), ResourceReader.ReadInt32(3268))
+        btnPrintCancel.Enabled = ResourceReader.ReadInt32(3268)
 
-        Holder136.Apply(Holder123.Apply(Me), ResourceReader.ReadInt32(3272))
+        grpUpgrade.Enabled = ResourceReader.ReadInt32(3272)
 
         'set UI to dtPrintRun view
-        InstanceHolder001.Apply(SplitSource.Apply(Me), ResourceReader.ReadInt32(3276))
+        SetProgress(ResourceReader.ReadInt32(3276))
 
-        SelfHolder1342.Apply(SplitSource.Apply(Me), _printRun.PrintQuantity)
+        ProgressBar1.Maximum = _printRun.PrintQuantity
 
-        Holder099.Apply(ListSource.Apply(Me), SelfHolder112.Invoke(StringTable.ReadString(9540), _printRun.PrintQuantity))
+        lblPrintingLabels.Text = String.Format(StringTable.ReadString(9540), _printRun.PrintQuantity)
 
         ' This must be set before the first send, because PrintTagRecord reads it to decide
         ' whether to send the next tag.
@@ -502,12 +502,12 @@ Partial Public Class frmBanjoWrite
 
             Case ResourceReader.ReadInt32(3284)
                 _printingLevel = ResourceReader.ReadInt32(3296)
-                ButtonTextSetter.Apply(PrintButtonLocator.Apply(Me), StringTable.ReadString(7498))
+                btnPrintPause.Text = StringTable.ReadString(7498)
 
             Case ResourceReader.ReadInt32(3288)
                 _printingLevel = ResourceReader.ReadInt32(3292)
                 SendTagToPrinter()
-                ButtonTextSetter.Apply(PrintButtonLocator.Apply(Me), StringTable.ReadString(7596))
+                btnPrintPause.Text = StringTable.ReadString(7596)
         End Select
     End Sub
 
@@ -527,19 +527,19 @@ Partial Public Class frmBanjoWrite
         _printingLevel = ResourceReader.ReadInt32(3304)
 
         'disable all components
-        Holder136.Apply(Holder123.Apply(Me), ResourceReader.ReadInt32(3308))
+        grpUpgrade.Enabled = ResourceReader.ReadInt32(3308)
 
         'clear form if required
 
         If clearForm Then
-            Holder057.Apply(SingletonHolder0262.Apply(Me), Nothing)
-            Holder057.Apply(SingletonHolder0702.Apply(Me), Nothing)
+            txtWritePartNumber.Text = Nothing
+            txtPrintQty.Text = Nothing
         Else
             'disable some components
-            Holder136.Apply(MaskedTextSource.Apply(Me), ValidatorCheck.Apply(_formValidator) And _tagManager IsNot Nothing)
+            btnPrintStart.Enabled = _formValidator.validateForm() And _tagManager IsNot Nothing
         End If
 
-        Dim insl = Holder016.Apply(SingletonHolder0262.Apply(Me))
+        txtWritePartNumber.Focus()
 
 
     End Sub
@@ -552,17 +552,17 @@ Partial Public Class frmBanjoWrite
         ' Without a printer control the resource default stands. The text, back colour and fore
         ' colour all follow this one flag.
         If _printerControl IsNot Nothing Then
-            bConnected = SingletonHolder0812.Apply(_printerControl)
+            bConnected = _printerControl.IsConnected
         End If
 
         Dim s As String
 
-        s = SelfHolder112.Invoke(StringTable.ReadString(9589), If(bConnected, StringTable.ReadString(9631), StringTable.ReadString(9614)))
+        s = String.Format(StringTable.ReadString(9589), If(bConnected, StringTable.ReadString(9631), StringTable.ReadString(9614)))
 
-        SelfHolder009.Apply(Holder085.Apply(Me), s)
+        tsslPrinterStatus.Text = s
 
-        SingletonHolder088.Apply(Holder085.Apply(Me), If(bConnected, SelfHolder089.Invoke(), InstanceHolder142.Invoke()))
-        SelfHolder131.Apply(Holder085.Apply(Me), If(bConnected, ForeColorSource.Invoke(), Holder088.Invoke()))
+        tsslPrinterStatus.BackColor = If(bConnected, Color.LightGreen, SystemColors.Control)
+        tsslPrinterStatus.ForeColor = If(bConnected, SystemColors.ControlText, Color.Red)
     End Sub
 
 
@@ -572,25 +572,39 @@ Partial Public Class frmBanjoWrite
     ''' </summary>
     Private Sub SendTagToPrinter()
 
-        _currentFilter = Holder050.Apply(_tagManager)
+        _currentFilter = _tagManager.GetNextTag()
 
-        Dim s As String = SingletonHolder050.Apply(_currentFilter)
-        s = SingletonHolder124.Apply(s, StringTable.ReadString(9646), StringTable.ReadString(9657))
-        s = SingletonHolder124.Apply(s, StringTable.ReadString(9668), "")
+        Dim s As String = _currentFilter.ToString()
+        s = ReplaceText(s, StringTable.ReadString(9646), StringTable.ReadString(9657))
+        s = ReplaceText(s, StringTable.ReadString(9668), "")
 
-        Dim sPrinterBarcodeString As String = SingletonHolder005.Invoke(_currentFilter)
+        Dim sPrinterBarcodeString As String = BanjoRFIDActuatorLabel.BuildLabelFormat(_currentFilter)
 
-        Dim sLine As String = StringJoiner.Invoke(StringTable.ReadString(9671), s)
+        Dim sLine As String = StringTable.ReadString(9671) & s
 
-        Holder020.Invoke(ResourceReader.ReadInt32(3316), sLine, New Object(ResourceReader.ReadInt32(3320) - 1) {})
+        Logger.Log(ResourceReader.ReadInt32(3316), sLine, New Object(ResourceReader.ReadInt32(3320) - 1) {})
 
-        Dim sLine2 As String = StringJoiner.Invoke(StringTable.ReadString(9698), sPrinterBarcodeString)
-        Holder020.Invoke(ResourceReader.ReadInt32(3324), sLine2, New Object(ResourceReader.ReadInt32(3328) - 1) {})
+        Dim sLine2 As String = StringTable.ReadString(9698) & sPrinterBarcodeString
+        Logger.Log(ResourceReader.ReadInt32(3324), sLine2, New Object(ResourceReader.ReadInt32(3328) - 1) {})
 
         ' The printer gets the barcode string, not the edited display text s.
-        Holder084.Apply(_printerControl, sPrinterBarcodeString)
+        _printerControl.SendLabelFormat(sPrinterBarcodeString)
 
     End Sub
+
+    ''' <summary>
+    ''' Shows Value on the progress bar, held inside the bar's range.
+    ''' </summary>
+    Private Sub SetProgress(Value As Integer)
+        ProgressBar1.Value = Math.Min(ProgressBar1.Maximum, Math.Max(ProgressBar1.Minimum, Value))
+    End Sub
+
+    ''' <summary>
+    ''' Text with OldValue replaced by NewValue, or Text unchanged when OldValue is empty.
+    ''' </summary>
+    Private Shared Function ReplaceText(Text As String, OldValue As String, NewValue As String) As String
+        Return If(String.IsNullOrEmpty(OldValue), Text, Text.Replace(OldValue, NewValue))
+    End Function
 
     ''' <summary>
     ''' The arguments are stored in fields because the calls below take only Me.
@@ -605,9 +619,9 @@ Partial Public Class frmBanjoWrite
         _messageDefaultButton = defaultButton
         _messageOptions = options
 
-        SlotHolder022.Invoke(Me)
-        SlotHolder039.Apply(SelfHolder34.Apply(Me))
-        InstanceHolder017.Apply(SelfHolder34.Apply(Me), ResourceReader.ReadInt32(3332))
+        LoadPanel()
+        pnlPrintStatus.BringToFront()
+        pnlPrintStatus.Visible = ResourceReader.ReadInt32(3332)
 
     End Sub
 
