@@ -285,20 +285,20 @@ Partial Public Class frmBanjoWrite
         End If
     End Function
 
-    Private Sub OnTagObserved(sender As Object, e As System.EventArgs) Handles btnInsertInitRecord.Click
+    Private Sub btnInsertInitRecord_Click(sender As Object, e As System.EventArgs) Handles btnInsertInitRecord.Click
         ' _currentTag must be set before this runs. Tags whose EPC data is not ACTUATOR128 record
         ' nothing and leave the button enabled.
         Dim encoding As EPCEncoding = Nothing
         TryParse(_currentTag.EPCString, encoding)
-        Dim EP As ACTUATOR128 = TryCast(encoding, ACTUATOR128)
-        If EP IsNot Nothing Then
+        Dim actuator As ACTUATOR128 = TryCast(encoding, ACTUATOR128)
+        If actuator IsNot Nothing Then
             Dim tagObs As TagObservation = New TagObservation
             tagObs.Antenna = AppConst.INDS_ANTENNA
             With tagObs
                 .ObservationDate = Date.Now
                 .ObsType = TagObservation.ObservationType.Initialize
                 .StationName = AppConst.LOAD_PRINTER
-                .writeActuator(EP)
+                .writeActuator(actuator)
             End With
             Banjo_DBManager.LogTagObservation(tagObs)
             ' Disabling the button stops the same tag from being recorded again through it.
@@ -318,7 +318,7 @@ Partial Public Class frmBanjoWrite
 
 #End Region
 
-    Private Sub OnPasteTextClick(sender As Object, e As EventArgs) Handles Button3.Click
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
 
         If String.IsNullOrEmpty(lblTagUniqueID.Text) Then
             Clipboard.Clear()
@@ -328,7 +328,7 @@ Partial Public Class frmBanjoWrite
 
 
     End Sub
-    Private Sub OnPasteDataClick(sender As Object, e As EventArgs) Handles Button4.Click
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
 
         If String.IsNullOrEmpty(lblPrintTagId.Text) Then
             Clipboard.Clear()
@@ -411,7 +411,7 @@ Partial Public Class frmBanjoWrite
                 Else 'print some more
                     ' The progress text is built from PrintedQty against PrintQuantity. The next
                     ' tag goes out only when _printingLevel matches; otherwise
-                    ' OnPrintingLevelChanged sends it later.
+                    ' btnPrintPause_Click sends it later.
                     lblPrintingLabels.Text = String.Format(StringTable.ReadString(9144), _printRun.PrintedQty + ResourceReader.ReadInt32(3188), _printRun.PrintQuantity)
 
                     'print again?
@@ -446,7 +446,7 @@ Partial Public Class frmBanjoWrite
 
     End Sub
 
-    Private Sub OnQuantityChanged(sender As Object, e As EventArgs) Handles btnPrintStart.Click
+    Private Sub btnPrintStart_Click(sender As Object, e As EventArgs) Handles btnPrintStart.Click
 
         'validate input against filelen, maxqty
         Dim quantity As Integer = Integer.Parse(txtPrintQty.Text)
@@ -495,9 +495,9 @@ Partial Public Class frmBanjoWrite
 
     ''' <summary>
     ''' Toggles on the print button. One state relabels the button; the other sends the next tag and
-    ''' restores the caption set in OnQuantityChanged.
+    ''' restores the caption set in btnPrintStart_Click.
     ''' </summary>
-    Private Sub OnPrintingLevelChanged(sender As Object, e As EventArgs) Handles btnPrintPause.Click
+    Private Sub btnPrintPause_Click(sender As Object, e As EventArgs) Handles btnPrintPause.Click
         Select Case _printingLevel
 
             Case ResourceReader.ReadInt32(3284)
@@ -512,7 +512,7 @@ Partial Public Class frmBanjoWrite
     End Sub
 
 #End Region
-    Private Sub OnSelectionChanged(sender As Object, e As EventArgs) Handles btnPrintCancel.Click
+    Private Sub btnPrintCancel_Click(sender As Object, e As EventArgs) Handles btnPrintCancel.Click
 
 
         SetControlsEnabled(ResourceReader.ReadInt32(3300))
@@ -653,13 +653,13 @@ Partial Public Class frmBanjoWrite
         If dwNumDevs = 0 Then
             rtxtFTDIInfo.AppendText("Failed to create list: " & ftStatus.ToString & vbNewLine)
         Else
-            Dim pA As List(Of FTDI.DeviceInfo) = Nothing
+            Dim devices As List(Of FTDI.DeviceInfo) = Nothing
 
             ftStatus = FTDI.StatusCode.OTHER_ERROR
 
-            If FTDIUSBPort.GetDeviceList(pA, ftStatus) AndAlso pA.Count > 0 Then
+            If FTDIUSBPort.GetDeviceList(devices, ftStatus) AndAlso devices.Count > 0 Then
 
-                For Each device In pA
+                For Each device In devices
                     ' Only these two IDs count as the reader. If several devices match, the last
                     ' one in the list wins, because each match overwrites the serial.
                     If device.ID = &H1A0601 OrElse device.ID = &H1A0600 Then
@@ -795,14 +795,14 @@ Partial Public Class frmBanjoWrite
 
         Dim bFound As Boolean = False
 
-        Dim pA As List(Of FTDI.DeviceInfo) = Nothing
+        Dim devices As List(Of FTDI.DeviceInfo) = Nothing
         Dim ftStatus As FTDI.StatusCode = FTDI.StatusCode.OTHER_ERROR
 
-        If FTDIUSBPort.GetDeviceList(pA, ftStatus) Then
-            For Each device In pA
+        If FTDIUSBPort.GetDeviceList(devices, ftStatus) Then
+            For Each device In devices
                 If (device.ID = &H1A0601 OrElse device.ID = &H1A0600) Then
                     ' Runs once for each matching device.
-                    SelectPrinterBySerial(device.SerialNumber)
+                    SelectReaderBySerial(device.SerialNumber)
                     bFound = True
                 End If
             Next
@@ -819,7 +819,7 @@ Partial Public Class frmBanjoWrite
     ''' Connects the reader that belongs to the given serial number.
     ''' </summary>
     ''' <param name="sSerialNumber">The serial number.</param>
-    Private Sub SelectPrinterBySerial(ByVal sSerialNumber As String)
+    Private Sub SelectReaderBySerial(ByVal sSerialNumber As String)
 
         ' An already connected reader only gets its power set. The serial and antenna are applied
         ' only when the reader is not connected.
@@ -920,7 +920,7 @@ Partial Public Class frmBanjoWrite
                 TryParse(_currentTag.EPCString, encoding)
                 Dim eActiv As Epc96Data = TryCast(encoding, Epc96Data)
 
-                Dim x As ACTUATOR128 = TryCast(encoding, ACTUATOR128)
+                Dim actuator As ACTUATOR128 = TryCast(encoding, ACTUATOR128)
 
                 If eActiv IsNot Nothing Then
 
@@ -934,21 +934,20 @@ Partial Public Class frmBanjoWrite
                                                         eActiv.BatchLot,
                                                         eActiv.SerialNumber,
                                                         eActiv.Count)
-                    ' The filter built above is shown with a 0x prefix. OnFilterUpdated and
+                    ' The filter built above is shown with a 0x prefix. btnUpgradeWriteTag_Click and
                     ' OnWriteDataResponse use this same filter later.
                     Me.lblUpgradeTagID.Text = String.Format("0x{0}", TagObservation.ToString(_currentFilter))
 
                     btnUpgradeWriteTag.Visible = _featureEnabled
 
-                ElseIf x IsNot Nothing Then
+                ElseIf actuator IsNot Nothing Then
 
-                    Me.lblTagUniqueID.Text = TagObservation.ToString(x)
+                    Me.lblTagUniqueID.Text = TagObservation.ToString(actuator)
 
-                    Dim y As UInt64 = x.SerNum
-                    Me.lblStatus.Text = y.ToString()
+                    Me.lblStatus.Text = actuator.SerNum.ToString()
 
                     Dim lookupRes As TagObservation = Nothing
-                    Dim storedTag As DBResponse = Banjo_DBManager.GetTagInitRecord(x, lookupRes)
+                    Dim storedTag As DBResponse = Banjo_DBManager.GetTagInitRecord(actuator, lookupRes)
 
                     ' The lock button is offered only when the lookup reports a serial-number
                     ' error.
@@ -1018,7 +1017,7 @@ Partial Public Class frmBanjoWrite
         End Try
     End Sub
 
-    Private Sub OnClearClicked(sender As Object, e As EventArgs) Handles btnStart.Click
+    Private Sub btnStart_Click(sender As Object, e As EventArgs) Handles btnStart.Click
 
         lblTagUniqueID.Text = ""
         lblStatus.Text = Nothing
@@ -1059,7 +1058,7 @@ Partial Public Class frmBanjoWrite
 
     End Sub
 
-    Private Sub OnFilterUpdated(sender As Object, e As EventArgs) Handles btnUpgradeWriteTag.Click
+    Private Sub btnUpgradeWriteTag_Click(sender As Object, e As EventArgs) Handles btnUpgradeWriteTag.Click
 
         If mRdrMgr Is Nothing Then Return
 
@@ -1086,16 +1085,16 @@ Partial Public Class frmBanjoWrite
 
             ' The observation takes the tag current when the response arrives, so a Clear before
             ' then leaves RFIDTID as Nothing.
-            Dim n As New TagObservation With {
+            Dim observation As New TagObservation With {
                 .Antenna = 1,
                 .ObservationDate = DateTime.Now(),
                 .ObsType = TagObservation.ObservationType.Modified,
                 .RFIDTID = If(_currentTag Is Nothing, Nothing, _currentTag.GetUniqueTagId())
             }
             ' The remaining observation fields come from the filter bytes.
-            n.writeActuator(_currentFilter)
+            observation.writeActuator(_currentFilter)
 
-            Dim res As DBResponse = Banjo_DBManager.LogTagObservation(n)
+            Banjo_DBManager.LogTagObservation(observation)
 
             lblStatus.Text = "Lock Successful"
 
@@ -1117,7 +1116,7 @@ Partial Public Class frmBanjoWrite
 
     End Sub
 
-    Private Sub UpdateTagIdDisplay(sender As Object, e As EventArgs) Handles nudTXPower.ValueChanged
+    Private Sub nudTXPower_ValueChanged(sender As Object, e As EventArgs) Handles nudTXPower.ValueChanged
 
         mRdrMgr.TxPower = CDbl(nudTXPower.Value)
 

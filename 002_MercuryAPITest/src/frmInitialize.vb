@@ -278,7 +278,7 @@ Partial Public Class frmInitialize
 
 #Region "Read / Write Enable Callbacks"
 
-    Private Sub OnReadEnabledCheck(ByVal sender As Object, ByVal e As EventArgs) Handles btnInventory.Click
+    Private Sub btnInventory_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnInventory.Click
         ' This toggles reading: a running read is stopped, otherwise a read task is started.
         If Me.mRdrMgr.IsReading Then
             Me.mRdrMgr.StopReadTag()
@@ -336,7 +336,7 @@ Partial Public Class frmInitialize
             ' On a successful write with auto-save on, the value is stepped down and saved right
             ' away.
             If Me.cbAutoIncrement.Checked Then
-                OnSaveEpcClick(Me, Nothing)
+                btnIncrement_Click(Me, Nothing)
                 Return
             End If
         Else
@@ -346,7 +346,7 @@ Partial Public Class frmInitialize
         End If
     End Sub
 
-    Private Sub OnSaveEpcClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnIncrement.Click
+    Private Sub btnIncrement_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnIncrement.Click
         Dim uriline As String = Replace(Me.txtTagID.Text, " ", "")
         ' An empty value falls back to the resource default before stepping down.
         If Len(uriline) = 0 Then
@@ -372,7 +372,7 @@ Partial Public Class frmInitialize
         Me.lblTags.BackColor = SystemColors.Control
     End Sub
 
-    Private Sub OnStateCheckChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtTagID.BackColorChanged
+    Private Sub txtTagID_BackColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtTagID.BackColorChanged
         ' Every write response sets the back colour to White, so after any write this turns manual
         ' data on.
         If Me.txtTagID.BackColor = Color.White Then
