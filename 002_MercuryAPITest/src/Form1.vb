@@ -90,7 +90,7 @@ Public Class Form1
 
         For Each item As String In mListUSBReaders
 
-            Dim x As Integer = cboPort.Items.Add(item)
+            cboPort.Items.Add(item)
 
         Next item
 
@@ -195,7 +195,7 @@ Public Class Form1
     End Sub
 
     Private Sub btnClearTagBuffer_Click(sender As Object, e As EventArgs) Handles btnClearTagBuffer.Click
-        Dim cleared As Boolean = reader.ClearTagBuffer()
+        reader.ClearTagBuffer()
     End Sub
 
     Private Sub btnWriteID_Click(sender As Object, e As EventArgs) Handles btnWriteID.Click

@@ -542,9 +542,9 @@ Partial Public Class M5eControl
 
                 If ExitEvent.WaitOne(0, False) Then
                     RunThread = False
-                    Dim WriteTagEventStatus As Boolean = mWriteTagEvent.Reset()
-                    Dim PollEventStatus As Boolean = mPollReaderEvent.Reset()
-                    Dim MassTagClearEventStatus As Boolean = mMassTagClearEvent.Reset()
+                    mWriteTagEvent.Reset()
+                    mPollReaderEvent.Reset()
+                    mMassTagClearEvent.Reset()
 
                 ElseIf Not IsConnected Then
                     ' This is retried on every pass while the port is closed. A failed
@@ -573,7 +573,7 @@ Partial Public Class M5eControl
                                 ' A failed temperature read is treated as a lost reader.
                                 ' Disconnecting makes the next pass reconnect and reconfigure.
                                 RaiseEvent StatusChange(Me, CtrlState.Faulted)
-                                Dim DisconnectResult As Integer = DisconnectFromReader()
+                                DisconnectFromReader()
                             End If
 
                         Case 0 'Exit Thread
@@ -594,7 +594,7 @@ Partial Public Class M5eControl
                             ' that calls StopWriteTag, so a retry needs another StartWriteTag.
                             ' Resetting here keeps the write from repeating before that stop is
                             ' processed.
-                            Dim WriteTagEventReset As Boolean = mWriteTagEvent.Reset()
+                            mWriteTagEvent.Reset()
 
                         Case 3 'Kill Tag
                             Dim ErrMsg As String = Nothing
@@ -739,7 +739,7 @@ Partial Public Class M5eControl
         '*******************************************************************************
             Case CtrlEventId.ReadTagStart
 
-                Dim Result As Boolean = ConfigTxPower()
+                ConfigTxPower()
 
                 mPollReaderEvent.Set()
                 mIsIdle = False
@@ -750,7 +750,7 @@ Partial Public Class M5eControl
 
             Case CtrlEventId.ReadTag
 
-                Dim Result As Boolean = ConfigTxPower()
+                ConfigTxPower()
 
                 PollReader(CUShort(Evnt.Data))
 
@@ -773,7 +773,7 @@ Partial Public Class M5eControl
 
                 RaiseEvent StatusChange(Me, CtrlState.WritingTag)
 
-                Dim Result As Boolean = ConfigTxPower()
+                ConfigTxPower()
 
                 mWriteTagEvent.Set()
                 mProcessTimeOutTimer.Change(mProcessTimeOut_ms, Timeout.Infinite)
@@ -782,7 +782,7 @@ Partial Public Class M5eControl
                 mTagToWrite = CType(Evnt.Data, String)
                 mIsIdle = False
                 SetState(CtrlState.KillingTag)
-                Dim Result As Boolean = ConfigTxPower()
+                ConfigTxPower()
                 mKillTagEvent.Set()
                 mProcessTimeOutTimer.Change(mProcessTimeOut_ms, Timeout.Infinite)
 
@@ -842,7 +842,7 @@ Partial Public Class M5eControl
                 '* Mass Tag Read Event
                 '*******************************************************************************
             Case CtrlEventId.MassTagClearStart
-                Dim Result As Boolean = ConfigTxPower()
+                ConfigTxPower()
                 ' A new manager per start drops every record from the previous clear. No process
                 ' timer is started, so this runs until MassTagClearStop.
                 mMassTagMgr = New MassTagWriteManager(CBool(Evnt.Data))
@@ -932,7 +932,7 @@ Partial Public Class M5eControl
             Result = mMercuryComm.SetCurrentTagProtocol(&H5US)
 
             Dim ReaderRegion As RegionCodes
-            Dim RegionRead As Boolean = mMercuryComm.GetCurrentRegion(ReaderRegion)
+            mMercuryComm.GetCurrentRegion(ReaderRegion)
 
             If Result Then
                 Result = mMercuryComm.SetCurrentRegion(mOperatingRegion)
@@ -1217,8 +1217,6 @@ Partial Public Class M5eControl
             NewEpcData = New UInt16(EpcData.Length) {}
             ErrMsg = Nothing
 
-            Dim PortOpen As Boolean = mMercuryComm.IsConnected
-
             If Not mMercuryComm.ReadTagMultiple(CUShort(500), NumTagsFound) Then
                 ErrMsg = "Failed to Read Tags"
                 Return False
@@ -1294,8 +1292,6 @@ Partial Public Class M5eControl
         Try
             ErrMsg = Nothing
 
-            Dim PortOpen As Boolean = mMercuryComm.IsConnected
-
             If Not mMercuryComm.ReadTagMultiple(CUShort(500), NumTagsFound) Then
                 ErrMsg = "Failed to Read Tags"
                 Return False
@@ -1358,8 +1354,6 @@ Partial Public Class M5eControl
         Try
             TagKilled = Nothing
             ErrMsg = Nothing
-
-            Dim PortOpen As Boolean = mMercuryComm.IsConnected
 
             If Not mMercuryComm.ReadTagMultiple(CUShort(500), NumTagsFound) Then
                 ErrMsg = "Failed to Read Tags"
@@ -1575,8 +1569,6 @@ Partial Public Class M5eControl
 
         Try
             ErrMsg = Nothing
-
-            Dim PortOpen As Boolean = mMercuryComm.IsConnected
 
             ' A whole-EPC select on FilterData, so only a tag whose EPC equals it is written.
             Dim Filter As New SelectFilter(SelectContents.Whole, True, False, &H20UI, 0US, FilterData)

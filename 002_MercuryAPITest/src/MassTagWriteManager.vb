@@ -43,7 +43,7 @@ Public Class MassTagWriteManager
         Dim HighU32 As UInt32 = &H0
         Dim LowU32 As UInt32 = &H5
         ' Gives (0 << 32) + 5 = 5.
-        Return CType(CType(HighU32, ULong) << 32, ULong) + CType(LowU32, ULong)
+        Return (CType(HighU32, ULong) << 32) + LowU32
     End Function
 
     Private Function GetNextSerial() As ULong
@@ -51,13 +51,13 @@ Public Class MassTagWriteManager
         ' Random.Next excludes the upper bound, so each half falls from 50000000 to 99999998.
         Dim HighU32 As UInt32 = rand.Next(50000000, 99999999)
         Dim LowU32 As UInt32 = rand.Next(50000000, 99999999)
-        Return CType(CType(HighU32, ULong) << 32, ULong) + CType(LowU32, ULong)
+        Return (CType(HighU32, ULong) << 32) + LowU32
     End Function
 
     Public Function GetNextEPCMem(Optional asDecimal As Boolean = False) As RenleTro.RFID.EPCglobal.TDS.EPCMemory
         Dim tempEPCBytes As Byte() = _NextTagEPC.ToByteArray
         Dim curIndex As Integer = tempEPCBytes.Length - 1
-        Console.WriteLine(IIf(asDecimal, 10, 16))
+        Console.WriteLine(If(asDecimal, 10, 16))
         ' Byte arithmetic is overflow-checked in Visual Basic, so a byte at &HFF is set to zero
         ' and the carry moves to the byte before it instead of adding one.
         If (tempEPCBytes(curIndex) And &HFF) = &HFF Then

@@ -951,7 +951,7 @@ Partial Public Class frmBanjoWrite
 
                     ' The lock button is offered only when the lookup reports a serial-number
                     ' error.
-                    btnInsertInitRecord.Visible = CBool(storedTag.ErrCode = ErrorCode.NO_DATA)
+                    btnInsertInitRecord.Visible = (storedTag.ErrCode = ErrorCode.NO_DATA)
 
                     ' Both branches overwrite the EPC text set above. The false branch shows the
                     ' lookup result, and the other branch shows the response's error message.
@@ -1125,7 +1125,7 @@ Partial Public Class frmBanjoWrite
     Private Sub UpdateButtonState(control As Control, value As Boolean)
 
         ' AndAlso short-circuits, so validateForm is not called while the feature is disabled.
-        btnPrintStart.Visible = If(_featureEnabled AndAlso _formValidator.validateForm() AndAlso _tagManager IsNot Nothing, True, False)
+        btnPrintStart.Visible = _featureEnabled AndAlso _formValidator.validateForm() AndAlso _tagManager IsNot Nothing
 
     End Sub
 

@@ -183,7 +183,7 @@ Public Class frmFlashFirmware
             ' Manager events may be raised off the UI thread. The call is posted back with
             ' BeginInvoke, so the control updates run later and this call returns at once.
             If InvokeRequired() Then
-                Dim asyncResult As IAsyncResult = BeginInvoke(New M5eControl.ConnectionStatusChangedDelegate(AddressOf Manager_ConnectionStatusChanged), IsConnected)
+                BeginInvoke(New M5eControl.ConnectionStatusChangedDelegate(AddressOf Manager_ConnectionStatusChanged), IsConnected)
             ElseIf IsConnected Then
                 ReaderStatus.Text = "Connected"
                 mIsRG950ConnectedToSlot = True
@@ -213,7 +213,7 @@ Public Class frmFlashFirmware
     Private Sub Manager_ReaderInformationChange(ByVal readerObj As M5eControl, ByVal readerInfo As ReaderInformation, ByVal portName As String) Handles mRdrMgr.ReaderInformationChange
         Try
             If InvokeRequired Then
-                Dim asyncResult As IAsyncResult = BeginInvoke(New M5eControl.ReaderInformationChangeDelegate(AddressOf Manager_ReaderInformationChange), readerObj, readerInfo, portName)
+                BeginInvoke(New M5eControl.ReaderInformationChangeDelegate(AddressOf Manager_ReaderInformationChange), readerObj, readerInfo, portName)
             Else
                 Log(LogLevel.Error, "readerObj.ComPort = {0} readerInfo.ReaderSerialNumber = {1}", readerObj.ComPort, readerInfo.ReaderSerialNumber)
 
@@ -229,7 +229,7 @@ Public Class frmFlashFirmware
                 Dim tempLabel, tempFwLabel As Label
                 Dim rdrFwVersion As Version = readerInfo.FirmwareVersion
                 ' The USB serial number is shown when the reader has no port name.
-                tsslFW.Text = String.Format("Connected to: {0}-[{1}]", CStr(IIf(String.IsNullOrEmpty(readerObj.ComPort), readerObj.SerialNumber, readerObj.ComPort)), rdrFwVersion.ToString)
+                tsslFW.Text = String.Format("Connected to: {0}-[{1}]", If(String.IsNullOrEmpty(readerObj.ComPort), readerObj.SerialNumber, readerObj.ComPort), rdrFwVersion.ToString)
                 ' The model is kept for btnFlashFirmware_Click, which must group the models the
                 ' same way as the Select below so the image matches the minimum shown.
                 rdrModel = CType(readerInfo.HardwareVersion, HardwareVersions)

@@ -173,7 +173,7 @@ Partial Public Class frmInitialize
         Array.Sort(ports)
 
         For Each port As String In ports
-            Dim index As Integer = cboPort.Items.Add(port)
+            cboPort.Items.Add(port)
         Next
 
         Dim devList As List(Of FTDI.DeviceInfo) = Nothing

@@ -45,7 +45,7 @@ Public Class frmMain
         ' once the dialog returns.
         Using x = New frmInitialize ' this is the form I want to show
             ' ShowDialog blocks until the tool closes.
-            Dim r As DialogResult = x.ShowDialog() ' show it
+            x.ShowDialog() ' show it
         End Using
         ' Runs only after the tool has closed and been disposed.
         Me.show
@@ -69,7 +69,7 @@ Public Class frmMain
     Private Sub btnForm1_Click(sender As Object, e As EventArgs) Handles btnForm1.Click
         Me.hide
         Using x = New Form1 ' this is the form I want to show
-            Dim r As DialogResult = x.ShowDialog() ' show it
+            x.ShowDialog() ' show it
         End Using
         Me.show
     End Sub
@@ -78,7 +78,7 @@ Public Class frmMain
     Private Sub btnfrmSearch_Click(sender As Object, e As EventArgs) Handles btnfrmSearch.Click
         Me.hide
         Using x = New frmSearch ' this is the form I want to show
-            Dim r As DialogResult = x.ShowDialog() ' show it
+            x.ShowDialog() ' show it
         End Using
         Me.show
     End Sub
@@ -95,7 +95,7 @@ Public Class frmMain
 	Private Sub btnBanjoTags_Click(sender As Object, e As EventArgs) Handles btnBanjoTags.Click
 		Me.hide
 		Using x = New frmBanjoWrite ' this is the form I want to show
-			Dim r As DialogResult = x.ShowDialog() ' show it
+			x.ShowDialog() ' show it
 		End Using
 		Me.show
 	End Sub

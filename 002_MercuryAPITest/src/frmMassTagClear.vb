@@ -173,7 +173,7 @@ Public Class frmMassTagClear
     Private Sub OnMassTagRead(sender As Object, c As TagRecord) Handles mRdrMgr.MassTagRead
         Try
             If Me.InvokeRequired Then
-                Dim ar As IAsyncResult = Me.BeginInvoke(New M5eControl.MassTagReadDelegate(AddressOf OnMassTagRead), sender, c)
+                Me.BeginInvoke(New M5eControl.MassTagReadDelegate(AddressOf OnMassTagRead), sender, c)
             Else
                 AddListItemToTagList(c)
             End If
@@ -185,7 +185,7 @@ Public Class frmMassTagClear
     Private Sub OnMassTagVerified(sender As Object, c As TagRecord) Handles mRdrMgr.MassTagVerified
         Try
             If Me.InvokeRequired Then
-                Dim ar As IAsyncResult = Me.BeginInvoke(New M5eControl.MassTagVerifiedDelegate(AddressOf OnMassTagVerified), sender, c)
+                Me.BeginInvoke(New M5eControl.MassTagVerifiedDelegate(AddressOf OnMassTagVerified), sender, c)
             Else
                 AddListItemToTagList(c)
             End If
@@ -197,7 +197,7 @@ Public Class frmMassTagClear
     Private Sub OnMassTagWriteResult(sender As Object, c As TagRecord, success As Boolean, msg As String) Handles mRdrMgr.MassTagWriteResult
         Try
             If Me.InvokeRequired Then
-                Dim ar As IAsyncResult = Me.BeginInvoke(New M5eControl.MassTagWriteResultDelegate(AddressOf OnMassTagWriteResult), sender, c, success, msg)
+                Me.BeginInvoke(New M5eControl.MassTagWriteResultDelegate(AddressOf OnMassTagWriteResult), sender, c, success, msg)
             Else
                 AddListItemToTagList(c)
             End If
@@ -252,7 +252,7 @@ Public Class frmMassTagClear
     Private Sub OnReaderInformationChange(sender As M5eControl, ri As ReaderInformation, s As String) Handles mRdrMgr.ReaderInformationChange
         Try
             If Me.InvokeRequired Then
-                Dim ar As IAsyncResult = Me.BeginInvoke(New M5eControl.ReaderInformationChangeDelegate(AddressOf OnReaderInformationChange), sender, ri, s)
+                Me.BeginInvoke(New M5eControl.ReaderInformationChangeDelegate(AddressOf OnReaderInformationChange), sender, ri, s)
             Else
                 lblFWVersion.Text = ri.FirmwareVersion.ToString()
                 lblReaderSN.Text = s

@@ -102,14 +102,14 @@ Public Class frmResetCALVENEXCodes
                         'Invalid device.
                         blnProgFound = False
                         lblStatus.Text = String.Format("Invalid device serial {0}.", ftUSBPortProg.SerialNumber)
-                        Dim intIndexInvalid As Integer = lbStatus.Items.Add(lblStatus.Text)
+                        lbStatus.Items.Add(lblStatus.Text)
                     Else
                         blnProgFound = True
                         strSerialConn = ftUSBPortProg.SerialNumber
 
                         lblStatus.Text = String.Format("The device serial {0} was found. Model: {1}",
                          ftUSBPortProg.SerialNumber, mdicFTDISerialsProg(ftUSBPortProg.SerialNumber))
-                        Dim intIndexNumber As Integer = lbStatus.Items.Add(lblStatus.Text)
+                        lbStatus.Items.Add(lblStatus.Text)
                         Connect_FTDI_Programmer(strSerialConn)
 
                         pnlResetCode.Enabled = True
@@ -133,7 +133,7 @@ Public Class frmResetCALVENEXCodes
 
         ' This is also reached when the connect attempt above failed.
         If Not FTUSBConn.IsConnected() Then
-            Dim intIndexFailed As Integer = lbStatus.Items.Add("Failed to connect to FTDI port.")
+            lbStatus.Items.Add("Failed to connect to FTDI port.")
             Exit Sub
         End If
 
@@ -143,12 +143,11 @@ Public Class frmResetCALVENEXCodes
 
         ' A VB array bound is the last index, so the buffer holds exactly intBuffSize bytes.
         Dim arrBuffer(CInt(intBuffSize - 1)) As Byte
-        Dim intBytesRead As UInteger = 0
-        Dim blnRead As Boolean = FTUSBConn.Port.Read(arrBuffer, 0, arrBuffer.Length) > 0
+        FTUSBConn.Port.Read(arrBuffer, 0, arrBuffer.Length)
         RenleTro.Logger.Log(RenleTro.Logger.LogLevel.Debug,
                                        String.Format("Read: {0}", RenleTro.Utility.ArrayEx.AsString(arrBuffer, "0", "")))
 
-        Dim intIndexNumber As Integer = lbStatus.Items.Add(String.Format("Reader FW: {0}",
+        lbStatus.Items.Add(String.Format("Reader FW: {0}",
                                         System.Text.Encoding.ASCII.GetString(arrBuffer).Replace(vbNullChar, String.Empty)))
     End Sub
 
@@ -162,7 +161,7 @@ Public Class frmResetCALVENEXCodes
 
         FTUSBConn = New FTDIUSBConnection
         ' 14400 baud, 8 data bits, no parity, 1 stop bit.
-        Dim blnConnected As Boolean = FTUSBConn.Connect(strSerialConn, 14400,
+        FTUSBConn.Connect(strSerialConn, 14400,
                                             RenleTro.FTDI.FTDI.Data_Bits.BITS_8,
                                             RenleTro.FTDI.FTDI.Parity.NONE,
                                             RenleTro.FTDI.FTDI.Stop_Bits.STOP_BITS_1)
@@ -171,11 +170,11 @@ Public Class frmResetCALVENEXCodes
 
     Private Sub DoWriteCode(ByVal strFTDI_Serial_Num As String) 'bld104i
         If FTUSBConn Is Nothing OrElse Not FTUSBConn.IsConnected() Then
-            Dim res = Connect_FTDI_Port(strFTDI_Serial_Num)
+            Connect_FTDI_Port(strFTDI_Serial_Num)
         End If
 
         If Not FTUSBConn.IsConnected() Then
-            Dim intIndexFailed As Integer = lbStatus.Items.Add("Port is not connected")
+            lbStatus.Items.Add("Port is not connected")
             Exit Sub
         End If
 
@@ -202,7 +201,7 @@ Public Class frmResetCALVENEXCodes
             Dim arrCommand() As Byte = System.Text.Encoding.ASCII.GetBytes(strCommand)
             ftPort.Write(arrCommand, 0, arrCommand.Length)
             If ftPort.LastStatusCode = FTDI.StatusCode.OK Then
-                Dim intIndexNumber As Integer = lbStatus.Items.Add("Code written to reader.")
+                lbStatus.Items.Add("Code written to reader.")
                 Exit Sub
             End If
 

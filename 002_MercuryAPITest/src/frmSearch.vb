@@ -36,7 +36,7 @@ Public Class frmSearch
         ' reach ConnectionStatusChanged after m_reader is set to Nothing.
         RemoveHandler m_reader.RFIDTagsRead, AddressOf tagFound_handler
         RemoveHandler m_reader.ConnectionStatusChanged, AddressOf ConnectionStatusChanged
-        Dim disposed = m_reader.Stop(500)
+        m_reader.Stop(500)
         m_reader = Nothing
     End Sub
 

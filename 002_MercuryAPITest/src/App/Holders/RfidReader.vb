@@ -58,7 +58,7 @@ Namespace Global.App.Holders
             AddHandler _connection.ConnectionStatusChanged, AddressOf OnConnectionStatusChanged
             AddHandler _connection.DataRx, AddressOf OnDataReceived
             If Not connection.IsConnected Then connection.Connect()
-            Dim tested As Boolean = TestConnection()
+            TestConnection()
         End Sub
 
         Public Function ConnectEthernet(address As String, Optional port As Integer = DEFAULT_PORT_TCP) As Boolean
@@ -122,7 +122,7 @@ Namespace Global.App.Holders
             ' ProcessData reads this flag on the receive thread. It is set before sending and
             ' reset after the wait, even when the wait times out.
             _multiline = ResourceReader.ReadInt32(10764) <> 0
-            Dim sent As Boolean = SendRaw(command)
+            SendRaw(command)
             Dim response As String = WaitForMessage(ResourceReader.ReadInt32(10768))
             _multiline = ResourceReader.ReadInt32(10772) <> 0
             Return response
@@ -189,7 +189,7 @@ Namespace Global.App.Holders
         Private Sub OnTimeout(state As Object)
             Dim signal As Threading.AutoResetEvent = TryCast(state, Threading.AutoResetEvent)
             If signal IsNot Nothing Then
-                Dim signalled As Boolean = signal.Set()
+                signal.Set()
             End If
         End Sub
 
@@ -290,7 +290,7 @@ Namespace Global.App.Holders
             ' new one. The caller's thread clears and dequeues it too, so each change holds its lock.
             SyncLock _responses
                 If _responses.Count >= ResourceReader.ReadInt32(10952) Then
-                    Dim discarded As String = _responses.Dequeue
+                    _responses.Dequeue()
                 End If
                 _responses.Enqueue(response)
             End SyncLock
@@ -329,7 +329,7 @@ Namespace Global.App.Holders
                 ' do not change the bytes being written. The file work stays off the receive path.
                 Dim data As Byte() = New Byte(_buffer.Count - ResourceReader.ReadInt32(11700) + ResourceReader.ReadInt32(11704) - 1) {}
                 _buffer.CopyTo(data, ResourceReader.ReadInt32(11708))
-                Dim queued As Boolean = Threading.ThreadPool.QueueUserWorkItem(AddressOf WriteLog, data)
+                Threading.ThreadPool.QueueUserWorkItem(AddressOf WriteLog, data)
             End Sub
 
             Private Sub WriteLog(state As Object)
@@ -370,7 +370,7 @@ Namespace Global.App.Holders
                             logPath = logPath & StringTable.ReadString(19416)
                         End If
                         If Not Directory.Exists(logPath) Then
-                            Dim created As DirectoryInfo = Directory.CreateDirectory(logPath)
+                            Directory.CreateDirectory(logPath)
                         End If
                         ' A Static local is shared by all calls on this instance, so appends from
                         ' concurrent work items do not interleave in the file.
