@@ -93,13 +93,13 @@ Partial Public Class frmInitialize
         If FTDIUSBPort.GetNumberAttachedDevices(numDevices, ftStatus) Then
             Debug.Print(String.Format("FTDI numDevices:{0}", numDevices))
         Else
-            Support.WriteLn(String.Format("Active FTDI device communication error: {0}", ftStatus.ToString))
+            Console.WriteLine(String.Format("Active FTDI device communication error: {0}", ftStatus.ToString))
             Return Nothing
         End If
 
         ' No attached devices gives Nothing, just as a failed count does.
         If numDevices = 0 Then
-            Support.WriteLn(String.Format("Active FTDI device communication error: {0}", ftStatus.ToString))
+            Console.WriteLine(String.Format("Active FTDI device communication error: {0}", ftStatus.ToString))
             Return Nothing
         End If
 
@@ -109,7 +109,7 @@ Partial Public Class frmInitialize
                 If (dev.ID = GEMINI_UHF_PID) OrElse (dev.ID = M6e_DevKit_PID) Then
                     m5eSerialNumber = dev.SerialNumber
                 End If
-                Support.WriteLn(String.Format("FTDI deviceinfo: flags:{0} type:{1} ID:{2} LocId:{3} SerialNumber:{4} Description: {5}", dev.Flags, dev.Type.ToString, dev.ID, dev.LocId, dev.SerialNumber, dev.Description))
+                Console.WriteLine(String.Format("FTDI deviceinfo: flags:{0} type:{1} ID:{2} LocId:{3} SerialNumber:{4} Description: {5}", dev.Flags, dev.Type.ToString, dev.ID, dev.LocId, dev.SerialNumber, dev.Description))
                 Dim bytesInQueue As UInt32 = 0
                 FT_GetQueueStatus(dev.ftHandle, bytesInQueue)
                 Debug.Print(String.Format("FT_STATUS_GetQueueStatus with inputHandle: {0}", bytesInQueue))
@@ -123,7 +123,7 @@ Partial Public Class frmInitialize
                     Debug.Print(String.Format("FT_STATUS_GetQueueStatus with {0}, rtnCode:{1}, bytes:{2}", bytesRxed, fts.ToString, BitConverter.ToString(rxData).Replace("-", "")))
                 End If
 
-                Support.WriteLn("")
+                Console.WriteLine("")
             Next
         End If
         Return m5eSerialNumber
@@ -134,15 +134,15 @@ Partial Public Class frmInitialize
 
         LoadDeviceList()
 
-        Label1.Text = CfgInit.InitIni.ReadTagEpcValue
+        Label1.Text = My.Settings.LastTagID
         ' Runs after LoadDeviceList so the saved device can be matched, and it replaces the USB
         ' reader picked there. FindStringExact returns -1 when the saved name is missing, which
         ' leaves nothing selected.
-        cboPort.SelectedIndex = cboPort.FindStringExact(CfgInit.InitIni.ReadReaderDevice)
+        cboPort.SelectedIndex = cboPort.FindStringExact(My.Settings.COMPort)
         ' Power is stored in hundredths: a stored 2500 shows as 25.
-        nudTXPower.Value = (CfgInit.InitIni.ReadTransmitPowerLimit) / 100
-        rbTH.Checked = CfgInit.InitIni.ReadRegionTH
-        rbEU3Region.Checked = CfgInit.InitIni.ReadRegionEU3
+        nudTXPower.Value = My.Settings.TXPower / 100
+        rbTH.Checked = (My.Settings.OperatingRegion = "TH")
+        rbEU3Region.Checked = (My.Settings.OperatingRegion = "EU3")
     End Sub
 
 #End Region
@@ -155,11 +155,11 @@ Partial Public Class frmInitialize
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub HandleFormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        CfgInit.InitIni.WriteTagEpcValue(Label1.Text)
+        My.Settings.LastTagID = Label1.Text
         ' Converts back to hundredths: 25.5 is written as 2550.
-        CfgInit.InitIni.WriteTransmitPowerLimit(CInt(nudTXPower.Value * 100))
+        My.Settings.TXPower = CUShort(nudTXPower.Value * 100)
         ' Saves the combo text, which is empty when nothing is selected.
-        CfgInit.InitIni.WriteReaderDevice(cboPort.Text)
+        My.Settings.COMPort = cboPort.Text
         If Not IsNothing(mRdrMgr) Then
             mRdrMgr.Stop(2000)
         End If
@@ -247,28 +247,28 @@ Partial Public Class frmInitialize
 
             Select Case state
                 Case M5eControl.CtrlState.Idle
-                    Me.lblStatus.Text = RM.GetString("device_status_ready")
+                    Me.lblStatus.Text = My.Resources.ResourceManager.GetString("device_status_ready")
                     Me.btnClose.Enabled = True
                     Me.cmdResetControl.Enabled = True
                     ' Each return to Idle resets auto read to the configured default.
-                    Me.chkAutoRead.Checked = DevCfg.cfgMercuryAPI.AutoReadByDefault
+                    Me.chkAutoRead.Checked = My.Settings.AutoReadByDefault
                 Case M5eControl.CtrlState.Faulted
-                    Me.lblStatus.Text = RM.GetString("device_status_faulted")
+                    Me.lblStatus.Text = My.Resources.ResourceManager.GetString("device_status_faulted")
                 Case M5eControl.CtrlState.Stopped
-                    Me.lblStatus.Text = RM.GetString("device_status_stopped")
+                    Me.lblStatus.Text = My.Resources.ResourceManager.GetString("device_status_stopped")
                     Call SetConnectedState(False)
                 Case M5eControl.CtrlState.ReadingTag
-                    Me.lblStatus.Text = RM.GetString("device_status_read")
+                    Me.lblStatus.Text = My.Resources.ResourceManager.GetString("device_status_read")
                 Case M5eControl.CtrlState.WritingTag
-                    Me.lblStatus.Text = RM.GetString("device_status_write")
+                    Me.lblStatus.Text = My.Resources.ResourceManager.GetString("device_status_write")
                 Case M5eControl.CtrlState.Gen2AutoInventory
-                    Me.lblStatus.Text = RM.GetString("device_status_auto_inventory")
+                    Me.lblStatus.Text = My.Resources.ResourceManager.GetString("device_status_auto_inventory")
                     ' Only the Idle state turns these buttons back on, so they stay off until the
                     ' control returns to Idle.
                     Me.btnClose.Enabled = False
                     Me.cmdResetControl.Enabled = False
                 Case M5eControl.CtrlState.Gen2WriteEPC
-                    Me.lblStatus.Text = RM.GetString("device_status_write_epc")
+                    Me.lblStatus.Text = My.Resources.ResourceManager.GetString("device_status_write_epc")
             End Select
         Catch ex As Exception
             Logging(Logger.LogLevel.ERR, "cannot refresh Settings Chkstat", ex.Message)
@@ -332,7 +332,7 @@ Partial Public Class frmInitialize
         If success Then
             Me.txtTagID.ForeColor = Color.Green
             Me.txtTagID.BackColor = Color.White
-            Me.lblTags.Text = RM.GetString("success_write")
+            Me.lblTags.Text = My.Resources.ResourceManager.GetString("success_write")
             ' On a successful write with auto-save on, the value is stepped down and saved right
             ' away.
             If Me.cbAutoIncrement.Checked Then
@@ -342,7 +342,7 @@ Partial Public Class frmInitialize
         Else
             Me.txtTagID.ForeColor = Color.Red
             Me.txtTagID.BackColor = Color.White
-            Me.lblTags.Text = RM.GetString("error_write")
+            Me.lblTags.Text = My.Resources.ResourceManager.GetString("error_write")
         End If
     End Sub
 
@@ -350,7 +350,7 @@ Partial Public Class frmInitialize
         Dim uriline As String = Replace(Me.txtTagID.Text, " ", "")
         ' An empty value falls back to the resource default before stepping down.
         If Len(uriline) = 0 Then
-            uriline = RM.GetString("webapi_default_uri")
+            uriline = My.Resources.ResourceManager.GetString("webapi_default_uri")
         End If
         ' The text box and LastEPC get the stepped-down value, not the one just written.
         Me.txtTagID.Text = DecrementString(uriline, 1)
